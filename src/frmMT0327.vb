@@ -47,18 +47,12 @@ Partial Public Class frmMT0327
     ''' </summary>
     Private Const C_FILE_MyXML As String = "\INI\MT0327_赤黒入力.xml"
 
-    ''' <summary>
-    ''' Declared without bounds, so it is Nothing until sized. Indexing it before a ReDim throws.
-    ''' </summary>
-    Private mblnFkeyUse() As Boolean                    'F11,F12用
+    Private mblnFkeyUse(C_MAX_Fkey) As Boolean          'F11,F12用
     Private mblnChk_Cancel As Boolean                   '登録/更新時 警告メッセージ用フラグ
     Private mblnERR_On As Boolean                       '登録/更新時 警告メッセージ用フラグ
 
     Private mblnFlgUpKey As Boolean                     '登録/更新画面から入力された場合にTrue
-    ''' <summary>
-    ''' Like mblnFkeyUse, this is Nothing until sized.
-    ''' </summary>
-    Private mctrlKey() As Control                       '未入力チェック用のコントロール配列
+    Private mctrlKey(C_MAX_項目) As Control             '未入力チェック用のコントロール配列
 
     Private mXml画面定義 As XmlData
 
