@@ -183,9 +183,9 @@ Partial Public Class frmMT0327
             .mlngTANTO = CLng(Me.txtTanto.Text)
             .mintKaisya = gintIni会社
             .mstrPGMID = gstrPGMID
-            ' The detail count is taken from the sheet rows, and no sub-detail rows are sent.
+            ' The detail count is taken from the sheet rows, the set components from fncMake仕入Data.
             .mintM_udt_Max = mrsMEISAI.MaxMRows
-            .mintMB_udt_Max = 0
+            .mintMB_udt_Max = .mudtMB.Length - 1
             .mintM_Raed_Max = gintReadMax
             .mudtT = gudtGoukei
         End With

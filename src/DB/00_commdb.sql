@@ -1,0 +1,9 @@
+-- 共通ＤＢクラス (clsCommDB.mclsCommDB) の採番テーブル: CD 999 = 仕入伝票番号 (pfcGetSirtzSEQ_999)
+CREATE TABLE SAIBAN (
+  KAISYA INTEGER NOT NULL,
+  CD     INTEGER NOT NULL,
+  NM     TEXT,
+  SEQ    INTEGER NOT NULL,
+  PRIMARY KEY (KAISYA, CD)
+);
+INSERT INTO SAIBAN (KAISYA, CD, NM, SEQ) VALUES (1, 999, '仕入伝票番号', 0);
