@@ -293,11 +293,13 @@ Namespace GrapeCity.Win.ElTabelle
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
 
+        Private menmScrollBars As ScrollBars = ScrollBars.None
         Public Property ScrollBars As ScrollBars
             Get
-                Return If(mscrV.Visible, ScrollBars.Vertical, ScrollBars.None)
+                Return menmScrollBars
             End Get
             Set(ByVal value As ScrollBars)
+                menmScrollBars = value
                 mscrV.Visible = (value And ScrollBars.Vertical) = ScrollBars.Vertical
             End Set
         End Property
@@ -585,7 +587,7 @@ Namespace GrapeCity.Win.ElTabelle
 
         Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
             Select Case keyData And Keys.KeyCode
-                Case Keys.Up, Keys.Down, Keys.Left, Keys.Right, Keys.Return, Keys.Home, Keys.End
+                Case Keys.Up, Keys.Down, Keys.Left, Keys.Right, Keys.Return
                     Return True
             End Select
             Return MyBase.IsInputKey(keyData)

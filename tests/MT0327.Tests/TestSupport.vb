@@ -1,0 +1,143 @@
+Imports System.Data.OracleClient
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(CollectionBehavior.CollectionPerAssembly)>
+
+''' <summary>
+''' テスト共通: 本体画面の起動、キー操作、開いたモーダル画面への応答、ＤＢ行の読み出し
+''' </summary>
+Public Module TestSupport
+
+    ''' <summary>表示されたメッセージボックスの本文（古い順）</summary>
+    Public glstMessages As New List(Of String)
+
+    Private mlstAnswers As New List(Of Func(Of Form, Boolean))
+    Private WithEvents mtmrAnswer As Timer
+
+    ''' <summary>
+    ''' 出荷時のＤＢから始め、利用者が起動するのと同じ手順で本体画面を開く
+    ''' </summary>
+    Public Function OpenMain(Optional ByVal objCommDB As clsCommDB.mclsCommDB = Nothing) As frmMT0327
+        Dim frm As frmMT0327
+
+        If gobjCommDB IsNot Nothing Then gobjCommDB.mcnnMate.Close()
+        IO.File.Delete(IO.Path.Combine(Application.StartupPath, "DB", "MT0327.db"))
+        glstMessages.Clear()
+        mlstAnswers.Clear()
+        If mtmrAnswer Is Nothing Then
+            mtmrAnswer = New Timer With {.Interval = 50}
+            mtmrAnswer.Start()
+        End If
+
+        If objCommDB Is Nothing Then
+            frm = New frmMT0327()
+        Else
+            frm = New frmMT0327(objCommDB)
+        End If
+        frm.Show()
+        Pump()
+        Return frm
+    End Function
+
+    ''' <summary>溜まったメッセージを処理する</summary>
+    Public Sub Pump()
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 次に開くモーダル画面に応答する。act が False を返す画面は飛ばして待ち続ける。
+    ''' </summary>
+    Public Sub Answer(ByVal act As Func(Of Form, Boolean))
+        mlstAnswers.Add(act)
+    End Sub
+
+    ''' <summary>メッセージボックスに result で答える（本文は glstMessages へ）</summary>
+    Public Sub AnswerMessage(ByVal result As DialogResult)
+        Answer(Function(f) CloseMessage(f, result))
+    End Sub
+
+    ''' <summary>種類 T の画面に act で応答する</summary>
+    Public Sub AnswerForm(Of T As Form)(ByVal act As Action(Of T))
+        Answer(Function(f)
+                   If TypeOf f IsNot T Then Return False
+                   act(DirectCast(f, T))
+                   Return True
+               End Function)
+    End Sub
+
+    Private Function CloseMessage(ByVal f As Form, ByVal result As DialogResult) As Boolean
+        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If fi Is Nothing Then Return False
+        glstMessages.Add(CStr(fi.GetValue(f)))
+        f.DialogResult = result
+        Return True
+    End Function
+
+    Private Sub mtmrAnswer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mtmrAnswer.Tick
+        Dim act As Func(Of Form, Boolean)
+
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not f.Modal OrElse Not f.Visible OrElse f.DialogResult <> DialogResult.None Then Continue For
+            If mlstAnswers.Count = 0 Then
+                ' 想定外の画面は閉じて、テストを止めずに失敗させる
+                If Not CloseMessage(f, DialogResult.Cancel) Then f.DialogResult = DialogResult.Cancel
+                Return
+            End If
+            act = mlstAnswers(0)
+            mlstAnswers.RemoveAt(0)
+            If Not act(f) Then mlstAnswers.Insert(0, act)
+            Return
+        Next
+    End Sub
+
+    ''' <summary>キーを押して離す（KeyPreview の画面、次にコントロールの順）</summary>
+    Public Sub Press(ByVal ctl As Control, ByVal key As Keys)
+        KeyDown(ctl, key)
+        KeyUp(ctl, key)
+    End Sub
+
+    Public Sub KeyDown(ByVal ctl As Control, ByVal key As Keys)
+        SendKey(ctl, key, "OnKeyDown")
+    End Sub
+
+    Public Sub KeyUp(ByVal ctl As Control, ByVal key As Keys)
+        SendKey(ctl, key, "OnKeyUp")
+    End Sub
+
+    Private Sub SendKey(ByVal ctl As Control, ByVal key As Keys, ByVal strMethod As String)
+        Dim frm As Form = ctl.FindForm()
+        Dim e As New KeyEventArgs(key)
+
+        If ctl IsNot frm Then ctl.Focus()
+        If frm.KeyPreview OrElse ctl Is frm Then CallProtected(frm, strMethod, e)
+        If Not e.Handled AndAlso ctl IsNot frm Then CallProtected(ctl, strMethod, e)
+        Pump()
+    End Sub
+
+    ''' <summary>コントロールの保護メソッド（OnKeyDown, OnDoubleClick など）を呼ぶ</summary>
+    Public Sub CallProtected(ByVal ctl As Object, ByVal strMethod As String, ByVal e As EventArgs)
+        ctl.GetType().GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(ctl, {e})
+    End Sub
+
+    ''' <summary>入力欄に打ち込み Enter で確定する</summary>
+    Public Sub Enter(ByVal txt As Control, ByVal strText As String)
+        txt.Focus()
+        txt.Text = strText
+        Press(txt, Keys.Enter)
+    End Sub
+
+    ''' <summary>本体のＤＢ接続で SELECT を実行する（値は :P0, :P1 … で渡す）</summary>
+    Public Function Rows(ByVal strSQL As String, ByVal ParamArray objArgs() As Object) As DataTable
+        Dim dtb As New DataTable
+        Dim cmd As New OracleCommand(strSQL, gobjCommDB.mcnnMate)
+
+        For i As Integer = 0 To objArgs.Length - 1
+            cmd.Parameters.AddWithValue(":P" & i.ToString, objArgs(i))
+        Next
+        Call New OracleDataAdapter(cmd).Fill(dtb)
+        Return dtb
+    End Function
+
+End Module
