@@ -408,7 +408,7 @@ Partial Public Class frmMT0327
             mblnFkeyUse(F11_検索) = True
             mblnFkeyUse(F12_実行) = False
             mblnFkeyUse(F13_赤黒変換) = True
-            mblnFkeyUse(F17_設定) = False
+            mblnFkeyUse(F17_設定) = True
             mblnFkeyUse(F5_前検索) = False
 
             'ファンクションキーパネル、初期設定
@@ -714,6 +714,7 @@ Partial Public Class frmMT0327
                     sub画面初期化(True)
 
                 End If
+                objFrm.Dispose()
                 objFrm = Nothing
 
                 CntFP.cntsubFP_Disp(1)

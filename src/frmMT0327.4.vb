@@ -218,8 +218,8 @@ Partial Public Class frmMT0327
                 blnReturn = gobjSITZ.FncSITZ_Delete_Syori()
 
                 If blnReturn Then
-                    ' In delete mode UpdateHenpinDenp writes 0 as HSDATE on the returned slip, so
-                    ' the link date is cleared after the purchase slip is deleted.
+                    ' In delete mode UpdateHenpinDenp clears the link on the returned slip after
+                    ' the purchase slip is deleted.
                     If 0 >= UpdateHenpinDenp(gudtMeisai(1), gobjSITZ.mudtKey.intSEQ) Then
                         strMsg = "返品伝票の黒伝票番号の削除に失敗しました。"
                         MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -341,10 +341,13 @@ Partial Public Class frmMT0327
         intSDate = fncCheck_CInt(txtSDate.Text)
         intDenpNO = fncCheck_CInt(txtDenp.Text)
 
-        ' Only the date is forced to 0 here. HDENP still receives intSEQ as passed in.
+        ' 削除時は返品伝票との紐付け(HSDATE/HDENP/HGYO/MGYO)を外す
+        Dim intLink As Integer = 1
         If genmMode = 処理Mode.削除 Then
             intSDate = 0
             intDenpNO = 0
+            intSEQ = 0
+            intLink = 0
         End If
 
         strSQL = "update SITZM set "
@@ -352,8 +355,8 @@ Partial Public Class frmMT0327
         strSQL &= " ,HDENP  = " & intSEQ.ToString
 
         ' These columns are counted to detect data, so they must be 1 on the linked row.
-        strSQL &= " ,HGYO   = 1 "       ' データがあるかをカウントしているので、設定を行う
-        strSQL &= " ,MGYO   = 1 "
+        strSQL &= " ,HGYO   = " & intLink.ToString       ' データがあるかをカウントしているので、設定を行う
+        strSQL &= " ,MGYO   = " & intLink.ToString
 
         strSQL &= " where "
         strSQL &= "      KAISYA = " & gintIni会社.ToString

@@ -663,6 +663,7 @@ Partial Public Class frmMT0327
                         gudtMeisai(intRow + 1).intCM1 = fncCheck_CInt(frmCM.txtCM1.Text)
                         gudtMeisai(intRow + 1).intCM2 = fncCheck_CInt(frmCM.txtCM2.Text)
                     End If
+                    frmCM.Dispose()
                 End If
 
             ' Toggles the delete mark between 0 and 1 in both the grid cell and gudtMeisai, then

@@ -28,60 +28,60 @@ Public Class frmMT0327_設定
     Private mtxtValue(14) As TextBox
 
     Private Sub frmMT0327_設定_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Slot N holds the controls numbered N-1 and pairs with gudt項目(N). Slot 12 is filled
-        ' through F実行, so that constant must stay 12 for the mapping to hold.
-        mrbn(2) = rbn1
-        mrbn(3) = rbn2
-        mrbn(4) = rbn3
-        mrbn(5) = rbn4
-        mrbn(6) = rbn5
-        mrbn(7) = rbn6
-        mrbn(8) = rbn7
-        mrbn(9) = rbn8
-        mrbn(10) = rbn9
-        mrbn(11) = rbn10
+        ' Slot N pairs with gudt項目(N) and holds the controls of the row labelled with that item
+        ' (2 返品伝票番号 is row 13; rows 1, 2 and 6 are unused). Slots 12 to 14 are not read.
+        mrbn(2) = rbn13
+        mrbn(3) = rbn3
+        mrbn(4) = rbn4
+        mrbn(5) = rbn5
+        mrbn(6) = rbn7
+        mrbn(7) = rbn8
+        mrbn(8) = rbn9
+        mrbn(9) = rbn10
+        mrbn(10) = rbn11
+        mrbn(11) = rbn12
         mrbn(F実行) = rbn11
         mrbn(13) = rbn12
         mrbn(14) = rbn13
 
-        mcboUse(2) = cmbUse1
-        mcboUse(3) = cmbUse2
-        mcboUse(4) = cmbUse3
-        mcboUse(5) = cmbUse4
-        mcboUse(6) = cmbUse5
-        mcboUse(7) = cmbUse6
-        mcboUse(8) = cmbUse7
-        mcboUse(9) = cmbUse8
-        mcboUse(10) = cmbUse9
-        mcboUse(11) = cmbUse10
+        mcboUse(2) = cmbUse13
+        mcboUse(3) = cmbUse3
+        mcboUse(4) = cmbUse4
+        mcboUse(5) = cmbUse5
+        mcboUse(6) = cmbUse7
+        mcboUse(7) = cmbUse8
+        mcboUse(8) = cmbUse9
+        mcboUse(9) = cmbUse10
+        mcboUse(10) = cmbUse11
+        mcboUse(11) = cmbUse12
         mcboUse(F実行) = cmbUse11
         mcboUse(13) = cmbUse12
         mcboUse(14) = cmbUse13
 
-        mcboInit(2) = cmbInit1
-        mcboInit(3) = cmbInit2
-        mcboInit(4) = cmbInit3
-        mcboInit(5) = cmbInit4
-        mcboInit(6) = cmbInit5
-        mcboInit(7) = cmbInit6
-        mcboInit(8) = cmbInit7
-        mcboInit(9) = cmbInit8
-        mcboInit(10) = cmbInit9
-        mcboInit(11) = cmbInit10
+        mcboInit(2) = cmbInit13
+        mcboInit(3) = cmbInit3
+        mcboInit(4) = cmbInit4
+        mcboInit(5) = cmbInit5
+        mcboInit(6) = cmbInit7
+        mcboInit(7) = cmbInit8
+        mcboInit(8) = cmbInit9
+        mcboInit(9) = cmbInit10
+        mcboInit(10) = cmbInit11
+        mcboInit(11) = cmbInit12
         mcboInit(F実行) = cmbInit11
         mcboInit(13) = cmbInit12
         mcboInit(14) = cmbInit13
 
-        mtxtValue(2) = txtValue1
-        mtxtValue(3) = txtValue2
-        mtxtValue(4) = txtValue3
-        mtxtValue(5) = txtValue4
-        mtxtValue(6) = txtValue5
-        mtxtValue(7) = txtValue6
-        mtxtValue(8) = txtValue7
-        mtxtValue(9) = txtValue8
-        mtxtValue(10) = txtValue9
-        mtxtValue(11) = txtValue10
+        mtxtValue(2) = txtValue13
+        mtxtValue(3) = txtValue3
+        mtxtValue(4) = txtValue4
+        mtxtValue(5) = txtValue5
+        mtxtValue(6) = txtValue7
+        mtxtValue(7) = txtValue8
+        mtxtValue(8) = txtValue9
+        mtxtValue(9) = txtValue10
+        mtxtValue(10) = txtValue11
+        mtxtValue(11) = txtValue12
         mtxtValue(F実行) = txtValue11
         mtxtValue(13) = txtValue12
         mtxtValue(14) = txtValue13

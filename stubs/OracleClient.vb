@@ -243,7 +243,8 @@ Namespace System.Data.OracleClient
 
         ''' <summary>
         ''' Adds the rows (and any missing columns) to the table: text columns as String, numbers as
-        ''' Decimal (Oracle NUMBER); an expression column is text when any of its values is text.
+        ''' Decimal (Oracle NUMBER); an expression column is text when any of its values is text (Object
+        ''' when there are no rows, so a later fill of the same table keeps the values' types).
         ''' Returns the count of rows added.
         ''' </summary>
         Public Function Fill(ByVal dtb As DataTable) As Integer
@@ -261,8 +262,8 @@ Namespace System.Data.OracleClient
                     Dim strName As String = rdr.mrdrLite.GetName(i)
                     If dtb.Columns.Contains(strName) Then Continue For
                     Dim typColumn As Type = rdr.mrdrLite.GetFieldType(i)
-                    If typColumn Is GetType(Object) Then            '式の列は値から
-                        typColumn = GetType(String)
+                    If typColumn Is GetType(Object) Then            '式の列は値から (行が無ければ型は分からず Object のまま)
+                        If lstRow.Count > 0 Then typColumn = GetType(String)
                         For Each objRow As Object() In lstRow
                             If TypeOf objRow(i) Is String Then typColumn = GetType(String) : Exit For
                             If TypeOf objRow(i) Is Decimal Then typColumn = GetType(Decimal)

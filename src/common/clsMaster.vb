@@ -24,7 +24,7 @@ Public MustInherit Class mclsMasterBase
             Dim objAda As New OracleClient.OracleDataAdapter(objCmd)
             objAda.Fill(dtb)
         Catch ex As Exception
-            mobjcommDB.psbログ出力ERR(mobjcommDB.mstrPGMID, strSQL, ex)
+            If mobjcommDB IsNot Nothing Then mobjcommDB.psbログ出力ERR(mobjcommDB.mstrPGMID, strSQL, ex)    '接続前 (fncInitDB 失敗時) は共通DB未設定
             Return Nothing
         End Try
         Return dtb

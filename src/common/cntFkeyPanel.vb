@@ -96,14 +96,18 @@ Namespace Global.cntFkeyPanel
             Return CInt(CType(sender, Button).Tag) + (mintPage - 1) * 12
         End Function
 
-        Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        ''' <summary>配置はパネル自身の ClientSize から(画面の AutoScale が子まで拡大した後も)</summary>
+        Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
             Dim intI As Integer
-            Dim intW As Integer = (Width - 16) \ 12         '４キー毎に隙間
-            MyBase.OnResize(e)
-            mlblMsg.SetBounds(2, 2, Width - 4, 24)
-            mpbrBar.SetBounds(Width - 206, 4, 200, 20)
+            Dim intW As Integer = (ClientSize.Width - 16) \ 12     '４キー毎に隙間
+            Dim intH As Integer = ClientSize.Height
+            MyBase.OnLayout(e)
+            If mbtnKey(11) Is Nothing Then Exit Sub                '作成途中(Controls.Add)の配置は飛ばす
+            If Parent IsNot Nothing Then intH = Math.Min(intH, Parent.ClientSize.Height - Top)  '親からはみ出す分は使わない
+            mlblMsg.SetBounds(2, 2, ClientSize.Width - 4, 24)
+            mpbrBar.SetBounds(ClientSize.Width - 206, 4, 200, 20)
             For intI = 0 To 11
-                mbtnKey(intI).SetBounds(4 + intI * intW + (intI \ 4) * 4, 30, intW - 2, Height - 33)
+                mbtnKey(intI).SetBounds(4 + intI * intW + (intI \ 4) * 4, 30, intW - 2, intH - 33)
             Next
         End Sub
 

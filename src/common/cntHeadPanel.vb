@@ -41,15 +41,22 @@ Namespace Global.cntHaedPanel
             Next
         End Sub
 
-        Protected Overrides Sub OnResize(ByVal e As EventArgs)
-            Dim intX() As Integer = {4, 84, 164, 244, 324, 404, 484}   '3〜9 の位置
+        ''' <summary>
+        ''' 配置はパネル自身の ClientSize から(画面の AutoScale が子まで拡大した後も)。
+        ''' 下段 3〜9 は右寄せ: 画面が左下に重ねるプリンター・処理区分ラベルに隠れない
+        ''' </summary>
+        Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+            Dim intW As Integer = ClientSize.Width
+            Dim intH As Integer = ClientSize.Height
+            Dim intRow As Integer = FontHeight + 6
             Dim intI As Integer
-            MyBase.OnResize(e)
-            mlblName(1).SetBounds(4, 2, Width \ 2 - 4, 20)
-            mlblName(2).SetBounds(Width \ 2, 2, Width \ 2 - 4, 20)
-            mlblName(0).SetBounds(4, 24, Width - 8, Height - 48)
-            For intI = 3 To 9
-                mlblName(intI).SetBounds(intX(intI - 3), Height - 22, If(intI = 9, Width - 488, 78), 20)
+            MyBase.OnLayout(e)
+            If mlblName(9) Is Nothing Then Exit Sub                '作成途中(Controls.Add)の配置は飛ばす
+            mlblName(1).SetBounds(4, 2, intW \ 2 - 4, intRow)
+            mlblName(2).SetBounds(intW \ 2, 2, intW \ 2 - 4, intRow)
+            mlblName(0).SetBounds(4, intRow + 2, intW - 8, intH - 2 * intRow - 4)
+            For intI = 3 To 9                                   '3〜8 は幅 80、9 は幅 160
+                mlblName(intI).SetBounds(intW - 644 + (intI - 3) * 80, intH - intRow - 2, If(intI = 9, 160, 78), intRow)
             Next
         End Sub
 

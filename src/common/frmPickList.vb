@@ -28,7 +28,7 @@ Public MustInherit Class frmPickList
             .MultiSelect = False
             .RowHeadersVisible = False
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect
-            .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+            .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill           'AllCells は Mono が名称の幅を測り違え「二…」と切れる
         End With
         lblCond.Dock = DockStyle.Top
         lblCond.Visible = False
@@ -61,6 +61,7 @@ Public MustInherit Class frmPickList
 
     Private Sub frmPickList_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
         If Me.Visible Then
+            Me.DialogResult = Windows.Forms.DialogResult.None          'Mono の ShowDialog は前回の結果を残す
             dgvList.DataSource = fncGetList()
             dgvList.Focus()
         End If

@@ -42,6 +42,7 @@ Namespace Global.cls共通
 
         Private Sub mFrmPassWord_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
             If Me.Visible Then
+                Me.DialogResult = Windows.Forms.DialogResult.None      'Mono の ShowDialog は前回の結果を残す
                 mintPassWord = 0
                 txtPass.Text = ""
                 txtPass.Focus()

@@ -163,6 +163,7 @@ Module modMyTool
         If mFrmMCalender Is Nothing Then mFrmMCalender = New frmMCalender
         With mFrmMCalender
             .mblnOutFlag = False
+            .DialogResult = DialogResult.None                   'Mono の ShowDialog は前回の結果を残す
             .mcalDate.SetDate(dteDate)
             If .ShowDialog() = DialogResult.OK Then
                 txtDate.Text = .mcalDate.SelectionStart.ToString("yyyy/MM/dd")
@@ -187,6 +188,7 @@ Public Class frmMCalender
         Dim btnOK As New Button
         Dim btnCancel As New Button
         Me.Text = "カレンダー"
+        Me.Font = New Font("ＭＳ ゴシック", 10)      '端数の付くポイント数 (既定 8.25) では Mono が日付・ボタンの文字を描かない
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

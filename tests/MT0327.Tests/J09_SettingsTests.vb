@@ -1,0 +1,90 @@
+Imports System.Reflection
+Imports System.Xml.Linq
+
+''' <summary>J9 設定（F17 = Shift+F5 → frmMT0327_設定、スーパーパスワード、編集、F12）</summary>
+Public Class J09_SettingsTests
+
+    Private Shared ReadOnly mstrXml As String = IO.Path.Combine(Application.StartupPath, "INI", "MT0327_赤黒入力.xml")
+    Private Shared mstrShown As String                          '設定画面の掛率の行に出ていた初期値
+
+    <Fact>
+    Public Sub SuperPasswordEditAndF12RewriteTheXmlAndApplyItToTheMainScreen()
+        Dim frm As frmMT0327 = OpenMain()
+        Dim bytOld() As Byte = IO.File.ReadAllBytes(mstrXml)
+
+        Try
+            AnswerTop(Function(f) Password(f, "9999"))
+            AnswerTop(Function(f) EditRatio(f, "80"))
+            AnswerTop(Function(f) Reply(f, DialogResult.Yes))
+            OpenSettings(frm)
+
+            Assert.Equal("100", mstrShown)
+            Assert.Equal({"この設定に更新してもよろしいですか？　"}, glstMessages)
+            Assert.Equal("掛率,0001,0001,0005,0001,00000,      80,掛率（％）を入力して下さい,", XDocument.Load(mstrXml).Root.Element("Xml掛率").Value)
+            Assert.Equal("80", frm.txtRatio.Text)
+            frm.Close()
+        Finally
+            IO.File.WriteAllBytes(mstrXml, bytOld)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WrongSuperPasswordOrNoAtThePromptLeavesTheXmlAsItWas()
+        Dim frm As frmMT0327 = OpenMain()
+        Dim bytOld() As Byte = IO.File.ReadAllBytes(mstrXml)
+
+        AnswerTop(Function(f) Password(f, "1234"))
+        AnswerTop(Function(f) Reply(f, DialogResult.OK))
+        OpenSettings(frm)
+        AnswerTop(Function(f) Password(f, "9999"))
+        AnswerTop(Function(f) EditRatio(f, "80"))
+        AnswerTop(Function(f) Reply(f, DialogResult.No))
+        OpenSettings(frm)
+
+        Assert.Equal({"パスワードが違います。処理を終了します。", "この設定に更新してもよろしいですか？　"}, glstMessages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmMT0327_設定)())
+        Assert.Equal(bytOld, IO.File.ReadAllBytes(mstrXml))
+        Assert.Equal("100", frm.txtRatio.Text)
+        frm.Close()
+    End Sub
+
+    ''' <summary>Shift を押したまま F5（２頁目の F17 設定）</summary>
+    Private Shared Sub OpenSettings(ByVal frm As frmMT0327)
+        KeyDown(frm, Keys.ShiftKey)
+        Press(frm, Keys.F5 Or Keys.Shift)
+        KeyUp(frm, Keys.ShiftKey)
+    End Sub
+
+    ''' <summary>設定画面の上に開く画面（パスワード・確認）へは、一番上のモーダル画面で答える</summary>
+    Private Shared Sub AnswerTop(ByVal act As Func(Of Form, Boolean))
+        Answer(Function(f) act(Application.OpenForms.Cast(Of Form)().Last(Function(x) x.Modal AndAlso x.Visible)))
+    End Sub
+
+    Private Shared Function Password(ByVal f As Form, ByVal strPass As String) As Boolean
+        If TypeOf f IsNot cls共通.mFrmPassWord Then Return False
+        f.Controls.OfType(Of TextBox)().First().Text = strPass
+        f.GetType().GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New Message(), Keys.Enter})
+        Return True
+    End Function
+
+    ''' <summary>掛率の行の初期値を打ち替え、F12（確認のメッセージはタイマーの外で開くよう後から）</summary>
+    Private Shared Function EditRatio(ByVal f As Form, ByVal strValue As String) As Boolean
+        Dim frmSet As frmMT0327_設定 = TryCast(f, frmMT0327_設定)
+
+        If frmSet Is Nothing OrElse frmSet.DialogResult <> DialogResult.None Then Return False
+        mstrShown = frmSet.txtValue9.Text
+        frmSet.txtValue9.Text = strValue
+        frmSet.BeginInvoke(New Action(Sub() Press(frmSet, Keys.F12)))
+        Return True
+    End Function
+
+    Private Shared Function Reply(ByVal f As Form, ByVal result As DialogResult) As Boolean
+        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+
+        If fi Is Nothing Then Return False
+        glstMessages.Add(CStr(fi.GetValue(f)))
+        f.DialogResult = result
+        Return True
+    End Function
+
+End Class
