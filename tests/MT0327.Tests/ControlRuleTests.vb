@@ -15,8 +15,8 @@ Public Class ControlRuleTests
                                                         intMaster = f.mintInMaster
                                                         f.DialogResult = DialogResult.Cancel
                                                     End Sub)
-        ShiftPress(frm, Keys.F1)                                    'F13 担当者検索
-        ShiftPress(frm, Keys.F12)                                   'F24 : F12 を使えるように
+        PressShifted(frm, Keys.F1)                                    'F13 担当者検索
+        PressShifted(frm, Keys.F12)                                   'F24 : F12 を使えるように
         AnswerMessage(DialogResult.OK)
         Press(frm, Keys.F12)                                        '明細がないので中止
 
@@ -64,13 +64,6 @@ Public Class ControlRuleTests
             Assert.False({frm.lblPrnTitle, frm.lblPrinter, frm.lbl処理区分}.Any(Function(c) c.Bounds.IntersectsWith(rct)), l.Text)
         Next
         frm.Close()
-    End Sub
-
-    ''' <summary>Shift を押したままキーを押す（パネル２頁目）</summary>
-    Private Shared Sub ShiftPress(ByVal frm As frmMT0327, ByVal key As Keys)
-        KeyDown(frm, Keys.ShiftKey)
-        Press(frm, key Or Keys.Shift)
-        KeyUp(frm, Keys.ShiftKey)
     End Sub
 
 End Class

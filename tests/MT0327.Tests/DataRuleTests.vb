@@ -184,13 +184,5 @@ Public Class DataRuleTests
         Return gobjSYOHN.fnc商品_get() AndAlso gobjSYOHN.mudtSYOHN(0).mstrNM = "シャツ"
     End Function
 
-    Private Shared Sub Exec(ByVal strSQL As String, ByVal ParamArray objArgs() As Object)
-        Dim cmd As New OracleCommand(strSQL, gobjCommDB.mcnnMate)
-
-        For i As Integer = 0 To objArgs.Length - 1
-            cmd.Parameters.AddWithValue(":P" & i.ToString, objArgs(i))
-        Next
-        cmd.ExecuteNonQuery()
-    End Sub
 
 End Class

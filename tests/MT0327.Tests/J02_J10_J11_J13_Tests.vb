@@ -42,13 +42,6 @@ Public MustInherit Class J02_J13_Base
             End Sub)
     End Sub
 
-    ''' <summary>Shift を押したまま F1（２頁目の F13 担当者）</summary>
-    Protected Shared Sub ShiftF1(ByVal frm As frmMT0327)
-        KeyDown(frm, Keys.ShiftKey)
-        Press(frm, Keys.F1 Or Keys.Shift)
-        KeyUp(frm, Keys.ShiftKey)
-    End Sub
-
     ''' <summary>初期設定ファイルの要素 strName を strValue に書き換える</summary>
     Protected Shared Sub SetIni(ByVal strName As String, ByVal strValue As String)
         Dim doc As XDocument = XDocument.Load(mstrIni)
@@ -69,7 +62,7 @@ Public Class J02_StaffTests
             Dim frm As frmMT0327 = OpenMain()
             AnswerPick(14, 2)
             AnswerPassword("1234")
-            ShiftF1(frm)
+            PressShifted(frm, Keys.F1)
 
             Assert.Equal({"00002", "佐藤花子"}, {frm.CntHP.mcntHP_NAME(8), frm.CntHP.mcntHP_NAME(9)})
             Assert.Equal(2, glngIni担当者)
@@ -94,7 +87,7 @@ Public Class J02_StaffTests
             AnswerPassword("1111")
             AnswerMessage(DialogResult.OK)
             AnswerPick(14, 1)                               'パスワード違いの後にもう一度一覧
-            ShiftF1(frm)
+            PressShifted(frm, Keys.F1)
 
             Assert.Equal({"パスワードが違います。担当者入力できません"}, glstMessages)
             Assert.Equal({"00001", "山田太郎"}, {frm.CntHP.mcntHP_NAME(8), frm.CntHP.mcntHP_NAME(9)})

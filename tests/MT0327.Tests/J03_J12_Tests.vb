@@ -21,15 +21,6 @@ Public MustInherit Class J03_J12_Base
         g.ActiveCellKey = strKey
     End Sub
 
-    ''' <summary>テスト用データの準備（値は :P0, :P1 …）</summary>
-    Protected Shared Sub Exec(ByVal strSQL As String, ByVal ParamArray objArgs() As Object)
-        Dim cmd As New OracleCommand(strSQL, gobjCommDB.mcnnMate)
-
-        For i As Integer = 0 To objArgs.Length - 1
-            cmd.Parameters.AddWithValue(":P" & i.ToString, objArgs(i))
-        Next
-        cmd.ExecuteNonQuery()
-    End Sub
 
     ''' <summary>SELECT の結果を "列,列;行…" の文字列で</summary>
     Protected Shared Function Dump(ByVal strSQL As String, ByVal ParamArray objArgs() As Object) As String

@@ -28,16 +28,6 @@ Public MustInherit Class SlipSteps
                                                End Sub)
     End Sub
 
-    ''' <summary>J3 の手順で赤伝 5001 から黒伝（伝票番号 1）を登録する</summary>
-    Protected Shared Sub MakeBlackSlip(ByVal frm As frmMT0327, Optional ByVal blnPrint As Boolean = False)
-        Enter(frm.txtH_Denp, "5001")
-        Enter(frm.txtDenp, "")
-        frm.chkPrint.Checked = blnPrint
-        AnswerMessage(DialogResult.No)                              'タグ番号の入力がありません。中止しますか？
-        AnswerMessage(DialogResult.Yes)                             '新規登録処理を実行しても…
-        Press(frm, Keys.F12)
-    End Sub
-
     ''' <summary>変更・削除モードで仕入先と伝票番号を打って Enter（伝票の読出し）</summary>
     Protected Shared Sub LoadSlip(ByVal frm As frmMT0327, ByVal strDenp As String)
         frm.txtSiire.Text = "101"

@@ -62,20 +62,14 @@ Public Class J08_PrintFlagClearTests
         cmd.Parameters.AddWithValue(":P0", 20261210)                '端末 2 の印刷待ち
         cmd.ExecuteNonQuery()
         AnswerMessage(DialogResult.No)
-        ShiftF3(frm)
+        PressShifted(frm, Keys.F3)
         Assert.Equal({2, 2}, {Denpr(1, 1), Denpr(9, 2)})
         AnswerMessage(DialogResult.Yes)
-        ShiftF3(frm)
+        PressShifted(frm, Keys.F3)
         Assert.Equal({0, 2}, {Denpr(1, 1), Denpr(9, 2)})
         Assert.Equal(2, glstMessages.Count)
         Assert.StartsWith("伝票印刷対象となっているデータを", glstMessages(1))
         frm.Close()
-    End Sub
-
-    Private Shared Sub ShiftF3(ByVal frm As frmMT0327)
-        KeyDown(frm, Keys.ShiftKey)
-        Press(frm, Keys.F3 Or Keys.Shift)
-        KeyUp(frm, Keys.ShiftKey)
     End Sub
 
 End Class
@@ -85,12 +79,7 @@ Public MustInherit Class PrintSteps
 
     ''' <summary>J3 の手順で赤伝 5001 から黒伝 (伝票番号 1、端末 1) を登録する。blnPrint = 伝票印刷 (DENPR 2)</summary>
     Protected Shared Sub QueueBlackSlip(ByVal frm As frmMT0327, Optional ByVal blnPrint As Boolean = True)
-        Enter(frm.txtH_Denp, "5001")
-        Enter(frm.txtDenp, "")
-        frm.chkPrint.Checked = blnPrint
-        AnswerMessage(DialogResult.No)                              'タグ番号の入力がありません。中止しますか？
-        AnswerMessage(DialogResult.Yes)                             '新規登録処理を実行しても…
-        Press(frm, Keys.F12)
+        MakeBlackSlip(frm, blnPrint)
         glstMessages.Clear()
     End Sub
 

@@ -15,8 +15,8 @@ Public Class J09_SettingsTests
         Try
             AnswerTop(Function(f) Password(f, "9999"))
             AnswerTop(Function(f) EditRatio(f, "80"))
-            AnswerTop(Function(f) Reply(f, DialogResult.Yes))
-            OpenSettings(frm)
+            AnswerTop(Function(f) CloseMessage(f, DialogResult.Yes))
+            PressShifted(frm, Keys.F5)
 
             Assert.Equal("100", mstrShown)
             Assert.Equal({"この設定に更新してもよろしいですか？　"}, glstMessages)
@@ -34,25 +34,18 @@ Public Class J09_SettingsTests
         Dim bytOld() As Byte = IO.File.ReadAllBytes(mstrXml)
 
         AnswerTop(Function(f) Password(f, "1234"))
-        AnswerTop(Function(f) Reply(f, DialogResult.OK))
-        OpenSettings(frm)
+        AnswerTop(Function(f) CloseMessage(f, DialogResult.OK))
+        PressShifted(frm, Keys.F5)
         AnswerTop(Function(f) Password(f, "9999"))
         AnswerTop(Function(f) EditRatio(f, "80"))
-        AnswerTop(Function(f) Reply(f, DialogResult.No))
-        OpenSettings(frm)
+        AnswerTop(Function(f) CloseMessage(f, DialogResult.No))
+        PressShifted(frm, Keys.F5)
 
         Assert.Equal({"パスワードが違います。処理を終了します。", "この設定に更新してもよろしいですか？　"}, glstMessages)
         Assert.Empty(Application.OpenForms.OfType(Of frmMT0327_設定)())
         Assert.Equal(bytOld, IO.File.ReadAllBytes(mstrXml))
         Assert.Equal("100", frm.txtRatio.Text)
         frm.Close()
-    End Sub
-
-    ''' <summary>Shift を押したまま F5（２頁目の F17 設定）</summary>
-    Private Shared Sub OpenSettings(ByVal frm As frmMT0327)
-        KeyDown(frm, Keys.ShiftKey)
-        Press(frm, Keys.F5 Or Keys.Shift)
-        KeyUp(frm, Keys.ShiftKey)
     End Sub
 
     ''' <summary>設定画面の上に開く画面（パスワード・確認）へは、一番上のモーダル画面で答える</summary>
@@ -75,15 +68,6 @@ Public Class J09_SettingsTests
         mstrShown = frmSet.txtValue9.Text
         frmSet.txtValue9.Text = strValue
         frmSet.BeginInvoke(New Action(Sub() Press(frmSet, Keys.F12)))
-        Return True
-    End Function
-
-    Private Shared Function Reply(ByVal f As Form, ByVal result As DialogResult) As Boolean
-        Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-
-        If fi Is Nothing Then Return False
-        glstMessages.Add(CStr(fi.GetValue(f)))
-        f.DialogResult = result
         Return True
     End Function
 

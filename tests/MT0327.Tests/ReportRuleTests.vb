@@ -43,13 +43,6 @@ Public Class ReportRuleTests
         Next
     End Sub
 
-    Private Shared Sub Exec(ByVal strSQL As String, ByVal ParamArray objArgs() As Object)
-        Dim cmd As New OracleCommand(strSQL, gobjCommDB.mcnnMate)
-        For i As Integer = 0 To objArgs.Length - 1
-            cmd.Parameters.AddWithValue(":P" & i.ToString, objArgs(i))
-        Next
-        cmd.ExecuteNonQuery()
-    End Sub
 
     ''' <summary>頁 intPage に置かれた、レイアウト (rptSITZ.rpx) のコントロール strName の文字 (位置と大きさで見分ける)</summary>
     Private Shared Function Texts(ByVal doc As Document, ByVal intPage As Integer, ByVal strName As String) As String()

@@ -67,7 +67,7 @@ Public Module TestSupport
                End Function)
     End Sub
 
-    Private Function CloseMessage(ByVal f As Form, ByVal result As DialogResult) As Boolean
+    Public Function CloseMessage(ByVal f As Form, ByVal result As DialogResult) As Boolean
         Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If fi Is Nothing Then Return False
         glstMessages.Add(CStr(fi.GetValue(f)))
@@ -126,6 +126,33 @@ Public Module TestSupport
         txt.Focus()
         txt.Text = strText
         Press(txt, Keys.Enter)
+    End Sub
+
+    ''' <summary>Shift を押したままキーを押す（パネル２頁目の F13～F24）</summary>
+    Public Sub PressShifted(ByVal frm As Form, ByVal key As Keys)
+        KeyDown(frm, Keys.ShiftKey)
+        Press(frm, key Or Keys.Shift)
+        KeyUp(frm, Keys.ShiftKey)
+    End Sub
+
+    ''' <summary>J3 の手順で赤伝 5001 から黒伝（伝票番号 1）を登録する。blnPrint = 伝票印刷 (DENPR 2)</summary>
+    Public Sub MakeBlackSlip(ByVal frm As frmMT0327, Optional ByVal blnPrint As Boolean = False)
+        Enter(frm.txtH_Denp, "5001")
+        Enter(frm.txtDenp, "")
+        frm.chkPrint.Checked = blnPrint
+        AnswerMessage(DialogResult.No)                              'タグ番号の入力がありません。中止しますか？
+        AnswerMessage(DialogResult.Yes)                             '新規登録処理を実行しても…
+        Press(frm, Keys.F12)
+    End Sub
+
+    ''' <summary>本体のＤＢ接続で更新系 SQL を実行する（値は :P0, :P1 … で渡す）</summary>
+    Public Sub Exec(ByVal strSQL As String, ByVal ParamArray objArgs() As Object)
+        Dim cmd As New OracleCommand(strSQL, gobjCommDB.mcnnMate)
+
+        For i As Integer = 0 To objArgs.Length - 1
+            cmd.Parameters.AddWithValue(":P" & i.ToString, objArgs(i))
+        Next
+        cmd.ExecuteNonQuery()
     End Sub
 
     ''' <summary>本体のＤＢ接続で SELECT を実行する（値は :P0, :P1 … で渡す）</summary>
