@@ -103,10 +103,6 @@ Namespace System.Data.OracleClient
         Public Sub AddWithValue(ByVal strName As String, ByVal objValue As Object)
             mlstParam.Add(New KeyValuePair(Of String, Object)(strName, objValue))
         End Sub
-
-        Public Sub Clear()
-            mlstParam.Clear()
-        End Sub
     End Class
 
     Public Class OracleCommand
@@ -216,16 +212,6 @@ Namespace System.Data.OracleClient
         Default Public ReadOnly Property Item(ByVal strName As String) As Object
             Get
                 Return fncOraValue(mrdrLite.GetValue(mrdrLite.GetOrdinal(strName)))
-            End Get
-        End Property
-
-        Public Function IsDBNull(ByVal i As Integer) As Boolean
-            Return mrdrLite.IsDBNull(i)
-        End Function
-
-        Public ReadOnly Property HasRows As Boolean
-            Get
-                Return mrdrLite.HasRows
             End Get
         End Property
 

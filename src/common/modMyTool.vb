@@ -165,6 +165,7 @@ Module modMyTool
             .mblnOutFlag = False
             .DialogResult = DialogResult.None                   'Mono の ShowDialog は前回の結果を残す
             .mcalDate.SetDate(dteDate)
+            .ActiveControl = .mcalDate                          '開くたびにカレンダーへフォーカス (キー操作で日付を選ぶ)
             If .ShowDialog() = DialogResult.OK Then
                 txtDate.Text = .mcalDate.SelectionStart.ToString("yyyy/MM/dd")
                 .mblnOutFlag = True

@@ -1,6 +1,6 @@
 Imports System.Data.OracleClient
 
-''' <summary>伝票の規則: キー 0 は条件なしの件数、削除伝票は数えず印刷しない、黒伝済みの赤伝は新規で読めない</summary>
+''' <summary>伝票の規則: キー 0 は条件なしの件数、削除伝票は数えず印刷しない</summary>
 Public Class ClsSITZRuleTests
     Inherits SlipSteps
 
@@ -8,8 +8,6 @@ Public Class ClsSITZRuleTests
     Public Sub ReturnSlipNumberCountsSlipsOfAnyStoreAndDate()
         Dim frm As frmMT0327 = OpenMain()
 
-        AnswerMessage(DialogResult.OK)
-        Enter(frm.txtH_Denp, "5002")                                '0 件
         Enter(frm.txtH_Denp, "5001")                                '1 件: 読出し
         Assert.Equal(3, frm.mrsMEISAI.MaxMRows)
 
@@ -22,8 +20,7 @@ Public Class ClsSITZRuleTests
         Press(frm, Keys.F3)
         AnswerMessage(DialogResult.OK)
         Enter(frm.txtH_Denp, "5001")                                '2 件: F11 で選ぶ
-        Assert.Equal({"この返品伝票はありません。" & vbCrLf & "     処理を中止します",
-                      "この返品伝票は複数あります。  F11 検索 で選択して下さい。" & vbCrLf & "     処理を中止します"}, glstMessages)
+        Assert.Equal({"この返品伝票は複数あります。  F11 検索 で選択して下さい。" & vbCrLf & "     処理を中止します"}, glstMessages)
         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
         frm.Close()
     End Sub
@@ -44,21 +41,6 @@ Public Class ClsSITZRuleTests
         Call New OracleCommand("UPDATE SITZT SET DELDATE = 99999999 WHERE KUBN = 1", gobjCommDB.mcnnMate).ExecuteNonQuery()
         Assert.Equal(1, gobjSITZ.FncSITZ_Check_SEQ())                '99999999 は有効
         Assert.Equal(3, gobjSITZ.FncSQL_DataTable_EXEC(fncMakePrintSQL(1), dtb))
-        frm.Close()
-    End Sub
-
-    <Fact>
-    Public Sub ReturnSlipWithABlackSlipIsRefusedInNewMode()
-        Dim frm As frmMT0327 = OpenMain()
-
-        MakeBlackSlip(frm)
-        Dim intSDate As Integer = gobjSITZ.mudtKey.intS_DATE       '黒伝の処理日付
-        glstMessages.Clear()
-        AnswerMessage(DialogResult.OK)
-        Enter(frm.txtH_Denp, "5001")
-        Assert.Equal("この返品伝票は既に 処理日：" & intSDate.ToString("0000/00/00") & " に黒伝票が作成されています。" &
-                     vbCrLf & "                   処理を中止します。", glstMessages.Single())
-        Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
         frm.Close()
     End Sub
 

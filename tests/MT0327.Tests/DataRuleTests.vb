@@ -1,43 +1,18 @@
 Imports System.Data.OracleClient
 
-''' <summary>データの規則: 初期設定、伝票採番、オプション、印刷SQL、その他名称、商品・セットマスター</summary>
+''' <summary>データの規則: 初期設定、オプション、印刷SQL、その他名称、商品・セットマスター</summary>
 Public Class DataRuleTests
 
     Private Const C_SET As Long = 4900000000035     'セット商品 (シャツ + 靴下)
 
     <Fact>
-    Public Sub SettingsWrittenBackAtCloseAreReadAgain()
-        Dim strIni As String = IniFile()
-        Dim frm As frmMT0327 = OpenMain()
-        Dim objCommDB As New clsCommDB.mclsCommDB With {.mstrPATH = Application.StartupPath}
-        Dim bytIni() As Byte = IO.File.ReadAllBytes(strIni)
-
-        Try
-            glngIni担当者 = 2                                       'J2 で替えた担当者
-            gobjCommDB.Xml初期設定.XmlSuperPassWord = "4321"
-            frm.Close()                                              'FormClosed → psb共通終了
-
-            Assert.True(objCommDB.pfc共通開始(Nothing))
-            Assert.Equal("2", objCommDB.Xml初期設定.Xml担当者)
-            gobjCommDB = objCommDB
-            Assert.True(fncStartMain())                              '書き戻した全項目が読める
-            Assert.Equal(2L, glngIni担当者)
-            Assert.Equal(4321, gintIniSuperPassWord)
-            Assert.Equal(1, gintIni伝票削除Pass)
-        Finally
-            IO.File.WriteAllBytes(strIni, bytIni)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub BadSettingsStopTheStart()
-        Dim strIni As String = IniFile()
-        Dim bytIni() As Byte = IO.File.ReadAllBytes(strIni)
+        Dim bytIni() As Byte = IO.File.ReadAllBytes(gstrIni)
         Const C_MSG As String = "プログラム開始できませんでした。強制終了いたします。"
 
         Try
             '開けないＤＢ: メッセージ、画面は閉じ、ログに残る
-            IO.File.WriteAllText(strIni, IO.File.ReadAllText(strIni).Replace("DB\MT0327.db", "NODIR\MT0327.db"))
+            IO.File.WriteAllText(gstrIni, IO.File.ReadAllText(gstrIni).Replace("DB\MT0327.db", "NODIR\MT0327.db"))
             Dim frm As frmMT0327 = OpenMain()
             Assert.Equal({"データベースに接続できませんでした。強制終了いたします。"}, glstMessages)
             Assert.False(frm.Visible)
@@ -46,30 +21,16 @@ Public Class DataRuleTests
             '初期設定ファイルが無い・壊れている
             gobjCommDB = New clsCommDB.mclsCommDB
             glstMessages.Clear()
-            IO.File.Delete(strIni)
+            IO.File.Delete(gstrIni)
             AnswerMessage(DialogResult.OK)
             Assert.False(fncStartMain())
-            IO.File.WriteAllText(strIni, "<XmlData><Xml会社>1</Xml会")
+            IO.File.WriteAllText(gstrIni, "<XmlData><Xml会社>1</Xml会")
             AnswerMessage(DialogResult.OK)
             Assert.False(fncStartMain())
             Assert.Equal({C_MSG, C_MSG}, glstMessages)
         Finally
-            IO.File.WriteAllBytes(strIni, bytIni)
+            IO.File.WriteAllBytes(gstrIni, bytIni)
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub BlankSlipNumberTakesTheNextCounterValueEachTime()
-        Dim frm As frmMT0327 = OpenMain()
-
-        For Each strDenp As String In {"1", "2"}
-            AnswerMessage(DialogResult.OK)                          '仕入先の入力がありません
-            Enter(frm.txtDenp, "")
-            Assert.Equal(strDenp, frm.txtDenp.Text)
-        Next
-        Assert.Equal(2D, Rows("SELECT SEQ FROM SAIBAN WHERE KAISYA = :P0 AND CD = :P1", 1, 999).Rows(0)(0))
-        Assert.Equal(2, glstMessages.Count)
-        frm.Close()
     End Sub
 
     <Fact>
@@ -166,10 +127,6 @@ Public Class DataRuleTests
         Assert.Equal("商品マスターに該当バラ商品の登録がありません。", fncCheck_Bara(1, C_SET))
         frm.Close()
     End Sub
-
-    Private Shared Function IniFile() As String
-        Return IO.Path.Combine(Application.StartupPath, "INI", "初期設定.xml")
-    End Function
 
     Private Shared Function LogFile() As String
         Return IO.Path.Combine(Application.StartupPath, "LOG", "MATE.log")

@@ -16,7 +16,7 @@ Public Class J01_StartTests
         Assert.Equal(2, frm.cboSiire.Items.Count)
         Assert.Equal(2, frm.cboTanto.Items.Count)
         Assert.Equal("本店", frm.lblTenpoNM.Text)
-        Assert.NotNull(frm.lblPrinter.Text)
+        Assert.Equal(fncCheckPrinter(""), frm.lblPrinter.Text)    '画面定義のプリンターは空欄: 既定のプリンター
         frm.Close()
     End Sub
 

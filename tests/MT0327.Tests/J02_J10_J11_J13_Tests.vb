@@ -1,15 +1,8 @@
 Imports System.Reflection
 Imports System.Xml.Linq
 
-''' <summary>J2・J10・J11・J13 共通: 一覧・パスワード・カレンダー画面への応答、初期設定ファイル</summary>
+''' <summary>J2・J10・J11・J13 共通: 一覧・カレンダー画面への応答、初期設定ファイルの書き換え</summary>
 Public MustInherit Class J02_J13_Base
-
-    Protected Shared ReadOnly mstrIni As String = IO.Path.Combine(Application.StartupPath, "INI", "初期設定.xml")
-
-    ''' <summary>開いた画面のキー処理（Enter・Esc）を呼ぶ</summary>
-    Protected Shared Sub KeyIn(ByVal f As Form, ByVal key As Keys)
-        f.GetType().GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {New Message(), key})
-    End Sub
 
     ''' <summary>マスター一覧（種類 intMaster）でコード lngCD の行を Enter で選ぶ。0 は取消</summary>
     Protected Shared Sub AnswerPick(ByVal intMaster As Integer, ByVal lngCD As Long)
@@ -17,18 +10,9 @@ Public MustInherit Class J02_J13_Base
             Sub(f)
                 Dim dgv As DataGridView = CType(GetType(frmPickList).GetProperty("dgvList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), DataGridView)
                 Assert.Equal(intMaster, f.mintInMaster)
-                If lngCD = 0 Then KeyIn(f, Keys.Escape) : Return
+                If lngCD = 0 Then KeyIn(Keys.Escape) : Return
                 dgv.CurrentCell = dgv.Rows.Cast(Of DataGridViewRow)().First(Function(r) CLng(r.Cells(0).Value) = lngCD).Cells(0)
-                KeyIn(f, Keys.Enter)
-            End Sub)
-    End Sub
-
-    ''' <summary>パスワード画面に打ち込み Enter</summary>
-    Protected Shared Sub AnswerPassword(ByVal strPass As String)
-        AnswerForm(Of cls共通.mFrmPassWord)(
-            Sub(f)
-                CType(GetType(cls共通.mFrmPassWord).GetField("txtPass", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), TextBox).Text = strPass
-                KeyIn(f, Keys.Enter)
+                KeyIn(Keys.Enter)
             End Sub)
     End Sub
 
@@ -42,11 +26,16 @@ Public MustInherit Class J02_J13_Base
             End Sub)
     End Sub
 
+    ''' <summary>カレンダーに keys を打つ</summary>
+    Protected Shared Sub AnswerCalendarKeys(ByVal ParamArray keys() As Keys)
+        AnswerForm(Of frmMCalender)(Sub(f) Array.ForEach(keys, AddressOf KeyIn))
+    End Sub
+
     ''' <summary>初期設定ファイルの要素 strName を strValue に書き換える</summary>
     Protected Shared Sub SetIni(ByVal strName As String, ByVal strValue As String)
-        Dim doc As XDocument = XDocument.Load(mstrIni)
+        Dim doc As XDocument = XDocument.Load(gstrIni)
         doc.Root.Element(strName).Value = strValue
-        doc.Save(mstrIni)
+        doc.Save(gstrIni)
     End Sub
 
 End Class
@@ -57,7 +46,7 @@ Public Class J02_StaffTests
 
     <Fact>
     Public Sub ShiftF1PicksAStaffWithPasswordAndUpdatesTheHeader()
-        Dim bytIni() As Byte = IO.File.ReadAllBytes(mstrIni)
+        Dim bytIni() As Byte = IO.File.ReadAllBytes(gstrIni)
         Try
             Dim frm As frmMT0327 = OpenMain()
             AnswerPick(14, 2)
@@ -69,13 +58,13 @@ Public Class J02_StaffTests
             Assert.Empty(glstMessages)
             frm.Close()
         Finally
-            IO.File.WriteAllBytes(mstrIni, bytIni)
+            IO.File.WriteAllBytes(gstrIni, bytIni)
         End Try
     End Sub
 
     <Fact>
     Public Sub UnknownStaffAtStartOrAWrongPasswordReopensTheLookup()
-        Dim bytIni() As Byte = IO.File.ReadAllBytes(mstrIni)
+        Dim bytIni() As Byte = IO.File.ReadAllBytes(gstrIni)
         Try
             SetIni("Xml担当者", "99")
             gFrmMs_Get.mintInMaster = 0
@@ -94,7 +83,7 @@ Public Class J02_StaffTests
             Assert.Equal(1, glngIni担当者)
             frm.Close()
         Finally
-            IO.File.WriteAllBytes(mstrIni, bytIni)
+            IO.File.WriteAllBytes(gstrIni, bytIni)
         End Try
     End Sub
 
@@ -160,12 +149,12 @@ Public Class J11_CalendarTests
     Public Sub HomeOrLabelClickWritesThePickedDate()
         Dim frm As frmMT0327 = OpenMain()
 
-        AnswerCalendar(#1/5/2027#)
+        AnswerCalendarKeys(Keys.Right, Keys.Enter)                          'キーで翌日
         Press(frm.txtSDate, Keys.Home)
-        AnswerCalendar(#1/6/2027#)
+        AnswerCalendarKeys(Keys.Right, Keys.Right, Keys.Enter)              '２度目もキーで
         CallProtected(frm.lblDDate, "OnClick", EventArgs.Empty)
 
-        Assert.Equal({"2027/01/05", "2027/01/06"}, {frm.txtSDate.Text, frm.txtDDate.Text})
+        Assert.Equal({Today.AddDays(1).ToString("yyyy/MM/dd"), Today.AddDays(2).ToString("yyyy/MM/dd")}, {frm.txtSDate.Text, frm.txtDDate.Text})
         Assert.Empty(glstMessages)
         frm.Close()
     End Sub
@@ -196,7 +185,7 @@ Public Class J13_CancelEndTests
 
     <Fact>
     Public Sub F3ClearsTheScreenAndF1ClosesWritingTheSettingsBack()
-        Dim bytIni() As Byte = IO.File.ReadAllBytes(mstrIni)
+        Dim bytIni() As Byte = IO.File.ReadAllBytes(gstrIni)
         Try
             SetIni("Xml担当Level", "5")                     '起動時に担当者マスターのレベル 9 になる
             Dim frm As frmMT0327 = OpenMain()
@@ -210,10 +199,10 @@ Public Class J13_CancelEndTests
 
             Press(frm, Keys.F1)
             Assert.True(frm.IsDisposed)
-            Dim xml As XElement = XDocument.Load(mstrIni).Root
+            Dim xml As XElement = XDocument.Load(gstrIni).Root
             Assert.Equal({"1", "9"}, {xml.Element("Xml担当者").Value, xml.Element("Xml担当Level").Value})
         Finally
-            IO.File.WriteAllBytes(mstrIni, bytIni)
+            IO.File.WriteAllBytes(gstrIni, bytIni)
         End Try
     End Sub
 

@@ -58,6 +58,10 @@ Public Class J03_NewBlackSlipTests
         Assert.Equal("1,1,2;3,3,2", Dump("SELECT GYO, LABELNO, KOSU FROM TAGTR WHERE KUBN = 1 ORDER BY GYO"))
         '返品伝票は黒伝の処理日付・SEQ を指す
         Assert.Equal(mintToday & ",1,1,1", Dump("SELECT DISTINCT HSDATE, HDENP, HGYO, MGYO FROM SITZM WHERE KUBN = 2"))
+        AnswerMessage(DialogResult.OK)                      '仕入先の入力がありません
+        Enter(frm.txtDenp, "")                              '次の空欄 Enter は次の番号
+        Assert.Equal("2", frm.txtDenp.Text)
+        Assert.Equal(2, glstMessages.Count)
         frm.Close()
     End Sub
 
@@ -75,9 +79,11 @@ Public Class J03_NewBlackSlipTests
         Assert.Equal("既にこの伝票はあります。 処理を中止します。", glstMessages(1))
 
         Press(frm, Keys.F3)
-        Exec("UPDATE SITZM SET HSDATE = 20261215, MGYO = 1 WHERE KUBN = 2")
+        MakeBlackSlip(frm)                                  '黒伝済みの赤伝は読めない
+        AnswerMessage(DialogResult.OK)
         Enter(frm.txtH_Denp, "5001")
-        Assert.StartsWith("この返品伝票は既に 処理日：2026/12/15 に黒伝票が作成されています。", glstMessages(2))
+        Assert.Equal("この返品伝票は既に 処理日：" & mintToday.ToString("0000/00/00") & " に黒伝票が作成されています。" &
+                     vbCrLf & "                   処理を中止します。", glstMessages.Last())
         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
         frm.Close()
     End Sub
@@ -94,13 +100,13 @@ Public Class J12_LineEditTests
 
         Enter(frm.txtH_Denp, "5001")
         Cell(frm, 0, "KOSU", "4")
-        Cell(frm, 0, "DKIN", "1100")                        '内税の行(TAXKUBN 1)は税込原単価
-        Assert.Equal(4400D, CDec(frm.mrsMEISAI.Item(0, "DKEI").Value))
-        Assert.Equal(1000D, gudtMeisai(1).decDKIN)           '税抜は税率マスターで
+        Cell(frm, 0, "DKIN", "1000")                        '税区分 0 の行は税抜原単価
+        Assert.Equal(4000D, CDec(frm.mrsMEISAI.Item(0, "DKEI").Value))
+        Assert.Equal(1100D, gudtMeisai(1).decDKINS)          '税込は税率マスターで
         Assert.Equal("8", frm.lblTkosu.Text)
-        Assert.Equal("4,400", frm.lblTDkei.Text)
-        Assert.Equal("13,200", frm.lblTUkei.Text)
-        Assert.Equal("4,400", frm.txtGoukei.Text)
+        Assert.Equal("4,000", frm.lblTDkei.Text)
+        Assert.Equal("12,000", frm.lblTUkei.Text)
+        Assert.Equal("4,400", frm.txtGoukei.Text)           '外税 400 を含む
         frm.Close()
     End Sub
 
@@ -112,9 +118,9 @@ Public Class J12_LineEditTests
         frm.txtRatio.Text = "60"
         Cell(frm, 1, "UKIN", "600")                         '靴下 3 足、原単価は未入力
         Assert.Equal(360D, gudtMeisai(2).decDKIN)            '600 x 60%
-        Assert.Equal(396D, CDec(frm.mrsMEISAI.Item(1, "DKIN").Value))  '内税の行は税込で表示
+        Assert.Equal(396D, gudtMeisai(2).decDKINS)
         Assert.Equal(550D, gudtMeisai(2).decUKINS)           '入力済みの税込売単価は残る
-        Assert.Equal("1,188", frm.lblTDkei.Text)
+        Assert.Equal("1,080", frm.lblTDkei.Text)
         frm.Close()
     End Sub
 
@@ -218,7 +224,6 @@ Public Class J12_LineEditTests
     Public Sub OuterTaxSupplierGetsTheTaxRecalculatedFromLinesAndFreightAndTaxEditsReachTheTotal()
         Dim frm As frmMT0327 = OpenMain()
 
-        Exec("UPDATE SITZM SET TAXKUBN = 0 WHERE KUBN = 2")        '返品伝票の明細を外税の商品に
         Enter(frm.txtH_Denp, "5001")
         Enter(frm.txtDenp, "")
         Cell(frm, 0, "DKIN", "1000")                         '税抜 1000 x 2
@@ -241,17 +246,16 @@ Public Class J12_LineEditTests
 
     <Fact>
     Public Sub WithTotalCheckOnATypedTotalUnlikeTheComputedOneStopsF12()
-        Dim strIni As String = IO.Path.Combine(Application.StartupPath, "INI", "初期設定.xml")
-        Dim bytIni() As Byte = IO.File.ReadAllBytes(strIni)
+        Dim bytIni() As Byte = IO.File.ReadAllBytes(gstrIni)
         Dim frm As frmMT0327 = Nothing
 
-        IO.File.WriteAllText(strIni, IO.File.ReadAllText(strIni).Replace("<Xml合計検証>0<", "<Xml合計検証>1<"))
+        IO.File.WriteAllText(gstrIni, IO.File.ReadAllText(gstrIni).Replace("<Xml合計検証>0<", "<Xml合計検証>1<"))
         Try
             frm = OpenMain()
             Assert.False(frm.txtGoukei.ReadOnly)
             Enter(frm.txtH_Denp, "5001")
             Enter(frm.txtDenp, "")
-            Cell(frm, 0, "DKIN", "1100")
+            Cell(frm, 0, "DKIN", "1000")                    '2,000 と消費税 200
             frm.txtGoukei.Text = "2,000"
             AnswerMessage(DialogResult.No)                  'タグ番号なしで続ける
             AnswerMessage(DialogResult.OK)
@@ -263,10 +267,10 @@ Public Class J12_LineEditTests
             AnswerMessage(DialogResult.No)
             AnswerMessage(DialogResult.Yes)
             Press(frm, Keys.F12)
-            Assert.Equal("2200", Dump("SELECT TDKEIN FROM SITZT WHERE KUBN = 1"))
+            Assert.Equal("2000,200", Dump("SELECT TDKEIN, TAXKIN FROM SITZT WHERE KUBN = 1"))
         Finally
             If frm IsNot Nothing Then frm.Close()
-            IO.File.WriteAllBytes(strIni, bytIni)
+            IO.File.WriteAllBytes(gstrIni, bytIni)
         End Try
     End Sub
 

@@ -1,20 +1,5 @@
-Imports System.Reflection
-
-''' <summary>J4〜J6 と伝票規則のテストが使う操作（伝票選択・パスワード・黒伝の作成）</summary>
+''' <summary>J4〜J6 と伝票規則のテストが使う操作（伝票の選択・読出し）</summary>
 Public MustInherit Class SlipSteps
-
-    ''' <summary>一覧・パスワード画面の ProcessCmdKey にキーを渡す（Enter：選択・確定）</summary>
-    Protected Shared Sub CmdKey(ByVal f As Form, ByVal key As Keys)
-        f.GetType().GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New Message(), key})
-    End Sub
-
-    ''' <summary>次の F7/F8 のパスワード画面に打ち込んで Enter</summary>
-    Protected Shared Sub AnswerPassword(ByVal strPass As String)
-        AnswerForm(Of FrmPassWard.frmPassW)(Sub(f)
-                                                f.Controls.OfType(Of TextBox)().First().Text = strPass
-                                                CmdKey(f, Keys.Enter)
-                                            End Sub)
-    End Sub
 
     ''' <summary>次の伝票選択画面で一覧の区分を lstKubn に取り、先頭の伝票を選ぶ</summary>
     Protected Shared Sub AnswerPickFirst(ByVal lstKubn As List(Of String))
@@ -24,7 +9,7 @@ Public MustInherit Class SlipSteps
                                                    For Each r As DataGridViewRow In dgv.Rows
                                                        lstKubn.Add(CStr(r.Cells(0).Value))
                                                    Next
-                                                   CmdKey(f, Keys.Enter)
+                                                   KeyIn(Keys.Enter)
                                                End Sub)
     End Sub
 
@@ -45,7 +30,7 @@ Public Class J04_SearchTests
         Dim frm As frmMT0327 = OpenMain()
         Dim lstKubn As New List(Of String)
 
-        AnswerForm(Of frmDENP_GET.mFrmDENP_GET)(Sub(f) CmdKey(f, Keys.Escape))     '取消: 何も読まない
+        AnswerForm(Of frmDENP_GET.mFrmDENP_GET)(Sub(f) KeyIn(Keys.Escape))     '取消: 何も読まない
         Press(frm, Keys.F11)
         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
         AnswerPickFirst(lstKubn)

@@ -18,7 +18,7 @@ Public Class J07_PrintTests
         AnswerPreview(DialogResult.No, Sub(doc) lstText = PageTexts(doc, 0))      '閉じる
         Press(frm, Keys.F9)
         Assert.Equal(2, Denpr(1, 1))
-        Assert.Empty({"外税商事", "本店", "山田太郎", "5001", "4900000000011", "シャツ", "4900000000035", "セット商品", "8,800", "-4,620",
+        Assert.Empty({"外税商事", "本店", "山田太郎", "5001", "4900000000011", "シャツ", "4900000000035", "セット商品", "8,000", "-4,200",
                       Format(CInt(Rows("SELECT DDATE FROM SITZT WHERE KUBN = 1").Rows(0)(0)), "0000/00/00")}.Except(lstText))
 
         AnswerPreview(DialogResult.Yes, Sub(doc) Return)                         '印刷
@@ -33,7 +33,7 @@ Public Class J07_PrintTests
         Dim intPages As Integer = 0
 
         QueueBlackSlip(frm, False)
-        AnswerPassword()
+        AnswerPassword("9999")
         Press(frm, Keys.F7)
         AnswerMessage(DialogResult.OK)
         Press(frm, Keys.F9)                                         'まだ伝票を出していない
@@ -81,11 +81,6 @@ Public MustInherit Class PrintSteps
     Protected Shared Sub QueueBlackSlip(ByVal frm As frmMT0327, Optional ByVal blnPrint As Boolean = True)
         MakeBlackSlip(frm, blnPrint)
         glstMessages.Clear()
-    End Sub
-
-    ''' <summary>F7 のパスワード画面に一致として答える</summary>
-    Protected Shared Sub AnswerPassword()
-        AnswerForm(Of FrmPassWard.frmPassW)(Sub(f) f.DialogResult = DialogResult.Yes)
     End Sub
 
     ''' <summary>

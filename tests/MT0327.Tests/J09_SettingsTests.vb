@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Xml.Linq
 
 ''' <summary>J9 設定（F17 = Shift+F5 → frmMT0327_設定、スーパーパスワード、編集、F12）</summary>
@@ -13,9 +12,9 @@ Public Class J09_SettingsTests
         Dim bytOld() As Byte = IO.File.ReadAllBytes(mstrXml)
 
         Try
-            AnswerTop(Function(f) Password(f, "9999"))
-            AnswerTop(Function(f) EditRatio(f, "80"))
-            AnswerTop(Function(f) CloseMessage(f, DialogResult.Yes))
+            AnswerPassword("9999")
+            Answer(Function(f) EditRatio(f, "80"))
+            AnswerMessage(DialogResult.Yes)
             PressShifted(frm, Keys.F5)
 
             Assert.Equal("100", mstrShown)
@@ -33,12 +32,12 @@ Public Class J09_SettingsTests
         Dim frm As frmMT0327 = OpenMain()
         Dim bytOld() As Byte = IO.File.ReadAllBytes(mstrXml)
 
-        AnswerTop(Function(f) Password(f, "1234"))
-        AnswerTop(Function(f) CloseMessage(f, DialogResult.OK))
+        AnswerPassword("1234")
+        AnswerMessage(DialogResult.OK)
         PressShifted(frm, Keys.F5)
-        AnswerTop(Function(f) Password(f, "9999"))
-        AnswerTop(Function(f) EditRatio(f, "80"))
-        AnswerTop(Function(f) CloseMessage(f, DialogResult.No))
+        AnswerPassword("9999")
+        Answer(Function(f) EditRatio(f, "80"))
+        AnswerMessage(DialogResult.No)
         PressShifted(frm, Keys.F5)
 
         Assert.Equal({"パスワードが違います。処理を終了します。", "この設定に更新してもよろしいですか？　"}, glstMessages)
@@ -47,18 +46,6 @@ Public Class J09_SettingsTests
         Assert.Equal("100", frm.txtRatio.Text)
         frm.Close()
     End Sub
-
-    ''' <summary>設定画面の上に開く画面（パスワード・確認）へは、一番上のモーダル画面で答える</summary>
-    Private Shared Sub AnswerTop(ByVal act As Func(Of Form, Boolean))
-        Answer(Function(f) act(Application.OpenForms.Cast(Of Form)().Last(Function(x) x.Modal AndAlso x.Visible)))
-    End Sub
-
-    Private Shared Function Password(ByVal f As Form, ByVal strPass As String) As Boolean
-        If TypeOf f IsNot cls共通.mFrmPassWord Then Return False
-        f.Controls.OfType(Of TextBox)().First().Text = strPass
-        f.GetType().GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New Message(), Keys.Enter})
-        Return True
-    End Function
 
     ''' <summary>掛率の行の初期値を打ち替え、F12（確認のメッセージはタイマーの外で開くよう後から）</summary>
     Private Shared Function EditRatio(ByVal f As Form, ByVal strValue As String) As Boolean

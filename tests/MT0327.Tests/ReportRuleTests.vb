@@ -27,9 +27,9 @@ Public Class ReportRuleTests
         Assert.Empty(Texts(doc, 2, "txtPageNum"))
         Assert.Empty(Texts(doc, 2, "lblHifun"))
         Assert.Empty(Texts(doc, 0, "txtDiffDKEIN"))
-        '原価計 100+200+…+1300 = 9,100、返品計は赤伝 5001 の 1 行目 2,200 の 13 行分を符号反転して -28,600
-        Assert.Equal({"9,100", "-28,600", "37,700"}, {"txtTDKEI", "txtSumH_DKEIN", "txtDiffDKEIN"}.Select(Function(n) Texts(doc, 1, n).Single()))
-        Assert.Equal({"100", "-2,200", "2,300"}, {"txtTDKEI", "txtSumH_DKEIN", "txtDiffDKEIN"}.Select(Function(n) Texts(doc, 2, n).Single()))
+        '原価計 100+200+…+1300 = 9,100、返品計は赤伝 5001 の 1 行目 2,000 の 13 行分を符号反転して -26,000
+        Assert.Equal({"9,100", "-26,000", "35,100"}, {"txtTDKEI", "txtSumH_DKEIN", "txtDiffDKEIN"}.Select(Function(n) Texts(doc, 1, n).Single()))
+        Assert.Equal({"100", "-2,000", "2,100"}, {"txtTDKEI", "txtSumH_DKEIN", "txtDiffDKEIN"}.Select(Function(n) Texts(doc, 2, n).Single()))
         frm.Close()
     End Sub
 

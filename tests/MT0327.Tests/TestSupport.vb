@@ -8,6 +8,9 @@ Imports System.Reflection
 ''' </summary>
 Public Module TestSupport
 
+    ''' <summary>スイートの初期設定ファイル</summary>
+    Public ReadOnly gstrIni As String = IO.Path.Combine(Application.StartupPath, "INI", "初期設定.xml")
+
     ''' <summary>表示されたメッセージボックスの本文（古い順）</summary>
     Public glstMessages As New List(Of String)
 
@@ -21,6 +24,7 @@ Public Module TestSupport
         Dim frm As frmMT0327
 
         If gobjCommDB IsNot Nothing Then gobjCommDB.mcnnMate.Close()
+        gobjCommDB = Nothing                                        '起動ごとに本体が自分で作る
         IO.File.Delete(IO.Path.Combine(Application.StartupPath, "DB", "MT0327.db"))
         glstMessages.Clear()
         mlstAnswers.Clear()
@@ -67,6 +71,16 @@ Public Module TestSupport
                End Function)
     End Sub
 
+    ''' <summary>次のパスワード画面（F7・F8 の frmPassW、担当者・設定の mFrmPassWord）に打ち込み Enter</summary>
+    Public Sub AnswerPassword(ByVal strPass As String)
+        Answer(Function(f)
+                   If TypeOf f IsNot FrmPassWard.frmPassW AndAlso TypeOf f IsNot cls共通.mFrmPassWord Then Return False
+                   f.Controls.OfType(Of TextBox)().First().Text = strPass
+                   KeyIn(Keys.Enter)
+                   Return True
+               End Function)
+    End Sub
+
     Public Function CloseMessage(ByVal f As Form, ByVal result As DialogResult) As Boolean
         Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If fi Is Nothing Then Return False
@@ -78,7 +92,7 @@ Public Module TestSupport
     Private Sub mtmrAnswer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mtmrAnswer.Tick
         Dim act As Func(Of Form, Boolean)
 
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()      '一番上の画面から
             If Not f.Modal OrElse Not f.Visible OrElse f.DialogResult <> DialogResult.None Then Continue For
             If mlstAnswers.Count = 0 Then
                 ' 想定外の画面は閉じて、テストを止めずに失敗させる
@@ -89,6 +103,19 @@ Public Module TestSupport
             mlstAnswers.RemoveAt(0)
             If Not act(f) Then mlstAnswers.Insert(0, act)
             Return
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' キーボードのフォーカスがあるコントロールへ打鍵する。利用者のキーと同じく PreProcessMessage
+    ''' (ProcessCmdKey・ProcessDialogKey) を通り、残りはそのコントロールの WndProc へ
+    ''' </summary>
+    Public Sub KeyIn(ByVal key As Keys)
+        Dim ctl As Control = Control.FromHandle(CType(GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("GetFocus", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Nothing, Nothing), IntPtr))
+
+        For Each intMsg As Integer In {&H100, &H101}                'WM_KEYDOWN, WM_KEYUP
+            Dim msg As Message = Message.Create(ctl.Handle, intMsg, New IntPtr(CInt(key)), IntPtr.Zero)
+            If Not ctl.PreProcessMessage(msg) Then ctl.GetType().GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {msg})
         Next
     End Sub
 
