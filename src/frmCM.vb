@@ -202,8 +202,8 @@ Public Class frmCM
             strMsg = "入力したコードに不正な番号があります。"
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
-            ' If CM1 was found, the unknown code must be CM2.
-            If blnCM1 = False Then
+            ' If CM1 was found or left at 0, the unknown code must be CM2.
+            If blnCM1 = False And txtCM1.Text <> "0" Then
                 Me.ActiveControl = CType(txtCM1, TextBox)
             Else
                 Me.ActiveControl = CType(txtCM2, TextBox)

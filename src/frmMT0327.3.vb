@@ -269,12 +269,11 @@ Partial Public Class frmMT0327
                 lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
                 cboTenpo.Enabled = False
                 Me.lblTenpoCD.Enabled = False
+            Else
+                Me.txtTenpo.Text = gintIni店舗.ToString
+
+                lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
             End If
-
-            ' txtTenpo ends up holding gintIni店舗 whichever branch above ran.
-            Me.txtTenpo.Text = gintIni店舗.ToString
-
-            lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
 
             ' The template is read, changed and assigned back so that the grid takes the
             ' two-decimal editor. Cell (5,0) gets it only when gbln数量小数桁 is set.

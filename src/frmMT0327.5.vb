@@ -218,11 +218,11 @@ Partial Public Class frmMT0327
                         Else
                             mctrlKey(ii).Text = ""
                             Me.lblTenpoNM.Text = ""                  '1.1.4.3
+
+
+                            mctrlKey(ii).Text = gintIni店舗.ToString
+                            Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
                         End If
-
-
-                        mctrlKey(ii).Text = gintIni店舗.ToString
-                        Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
 
                     Case 5
                         mctrlKey(ii).Text = gudt項目(ii).strNewSet

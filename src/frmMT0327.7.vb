@@ -110,9 +110,8 @@ Partial Public Class frmMT0327
         gudtGoukei.decTUKEIS = lngukeis
         gudtGoukei.decTUKEIN = lngukein
         gudtGoukei.decNEBIKI = 0
-        ' txtUnsou must hold numeric text here; unlike the fncCheck helpers, CType has no zero
-        ' fallback.
-        gudtGoukei.decSORYO = CType(Me.txtUnsou.Text, Decimal)
+        ' A blank txtUnsou (cleared, then F12) counts as 0, like the tax below.
+        gudtGoukei.decSORYO = CType(fncCheck_CLng(Me.txtUnsou.Text), Decimal)
         ' The saved tax comes from the text box, not from decOldT, so a hand-entered amount is
         ' what gets stored.
         gudtGoukei.decTAXKIN = CType(fncCheck_CLng(Me.txtTAX.Text), Decimal)
@@ -467,7 +466,7 @@ Partial Public Class frmMT0327
         gudtMeisai(intMeisaiRow).intKIKAKCD5 = udtSYOHN.mintKIKAKCD5
         gudtMeisai(intMeisaiRow).intKIKAKCD6 = udtSYOHN.mintKIKAKCD6
         gudtMeisai(intMeisaiRow).intHINKUBN1 = udtSYOHN.mintHINKUBN1
-        gudtMeisai(intMeisaiRow).intHINKUBN2 = udtSYOHN.mintKIKAKCD2
+        gudtMeisai(intMeisaiRow).intHINKUBN2 = udtSYOHN.mintHINKUBN2
         gudtMeisai(intMeisaiRow).intGENKA = udtSYOHN.mintGENKA
         gudtMeisai(intMeisaiRow).intPRES = udtSYOHN.mintPRES
         gudtMeisai(intMeisaiRow).intMGyo = 0
@@ -475,7 +474,7 @@ Partial Public Class frmMT0327
         gudtMeisai(intMeisaiRow).strName = udtSYOHN.mstrNM
         gudtMeisai(intMeisaiRow).strCOLONAME = udtSYOHN.mstrCOLOR
         gudtMeisai(intMeisaiRow).strSIZENAME = udtSYOHN.mstrSSIZE
-        gudtMeisai(intMeisaiRow).strKISETUNM = udtSYOHN.mstrCOLOR
+        gudtMeisai(intMeisaiRow).strKISETUNM = fncGetNM_MyTable(gdtb季節, udtSYOHN.mintKISETU)
         gudtMeisai(intMeisaiRow).intSIRTAX = udtSYOHN.mintSIRTAX
         gudtMeisai(intMeisaiRow).decTAGTEIKA = udtSYOHN.mdecTEIKA
         gudtMeisai(intMeisaiRow).decTEIKA = udtSYOHN.mdecTEIKA

@@ -1118,10 +1118,10 @@ Module modMT0327
             intKUBN = CInt(row("KUBN"))
             'マイナス伝票の場合符号を反転する
             If intKUBN = 2 OrElse intKUBN = F実行 Then
-                row("KOSU") = -1 * CInt(row("KOSU"))
+                row("KOSU") = -1 * CDec(row("KOSU"))
                 row("DKEIN") = -1 * CDec(row("DKEIN"))
                 row("UKEIN") = -1 * CDec(row("UKEIN"))
-                row("TKOSU") = -1 * CInt(row("TKOSU"))
+                row("TKOSU") = -1 * CDec(row("TKOSU"))
                 row("TDKEIN") = -1 * CDec(row("TDKEIN"))
                 row("TUKEIN") = -1 * CDec(row("TUKEIN"))
             End If
@@ -1185,9 +1185,8 @@ Module modMT0327
         ' An int端末No of 0 or less drops the terminal filter, so every printed slip of the company
         ' has its DENPR reset, not just this terminal's.
         If int端末No > 0 Then strBuff = strBuff & "   AND TNMTNO  = " & int端末No.ToString      '端末No
-        ' Only DELDATE 0 rows are reset, while both print queries also select DELDATE 99999999, so
-        ' such slips keep DENPR 2 and are picked up again by the next fncMakePrintSQL run.
-        strBuff = strBuff & "   AND DELDATE = 0 "          '削除日 = 0 "
+        ' Both "not deleted" values that the print queries select are reset.
+        strBuff = strBuff & "   AND (DELDATE = 0 OR DELDATE = 99999999) "          '削除日 = 0 or 99999999
         ' ExecuteNonQuery returns the affected row count, so 0 rows updated still counts as
         ' success; only the -1 from a caught exception returns False.
         If oraWrite(strBuff) >= 0 Then

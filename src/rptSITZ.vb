@@ -300,11 +300,17 @@ Public Class rptSITZ
     End Sub
 
     ''' <summary>
-    ''' Runs after the slip header prints, so line numbering and the per-page count start again from
-    ''' zero for each slip (DENP).
+    ''' Runs after the slip header prints, also when it repeats on a continuation page, so the
+    ''' per-page count starts again from zero on each page of a slip (DENP).
     ''' </summary>
     Private Sub GroupHeader5_AfterPrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupHeader5.AfterPrint
         Me.mintLineCnt = 0
+    End Sub
+
+    ''' <summary>
+    ''' Runs once at the end of each slip, so line numbering starts again from 1 for the next slip.
+    ''' </summary>
+    Private Sub GroupFooter5_AfterPrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupFooter5.AfterPrint
         Me.mintLineGyo = 0
     End Sub
 

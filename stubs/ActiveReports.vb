@@ -390,7 +390,7 @@ Namespace DataDynamics.ActiveReports
 
         ''' <summary>
         ''' 改ページ。ページヘッダの後に開いているグループ (intUpTo より外側) のヘッダを、
-        ''' 本文のないまま前頁の末尾に残ったものは移し、ほかは RepeatStyle に従って繰り返す。
+        ''' 本文のないまま前頁の末尾に残ったものは移し、ほかは RepeatStyle に従って繰り返す (Format・BeforePrint・AfterPrint も起きる)。
         ''' </summary>
         Private Sub subNewPage(ByVal row As DataRow, ByVal intUpTo As Integer, ByVal blnFooter As Boolean)
             Dim dicMove As New Dictionary(Of Integer, Object())
@@ -436,8 +436,11 @@ Namespace DataDynamics.ActiveReports
                 ElseIf mblnOpen(g) AndAlso (mlstGH(g).RepeatStyle = RepeatStyle.OnPageIncludeNoDetail _
                        OrElse (mlstGH(g).RepeatStyle = RepeatStyle.All AndAlso Not blnFooter)) Then
                     subBind(mlstGH(g), row)
+                    mlstGH(g).subFormat()
                     subSummary(mlstGH(g))
+                    mlstGH(g).subBeforePrint()
                     fncDraw(mlstGH(g))
+                    mlstGH(g).subAfterPrint()
                 End If
             Next
         End Sub

@@ -125,6 +125,7 @@ Namespace Global.clsSYOHN
             Dim mintKIKAKCD5 As Integer
             Dim mintKIKAKCD6 As Integer
             Dim mintHINKUBN1 As Integer
+            Dim mintHINKUBN2 As Integer
         End Structure
 
         Public mudtSYOHN(0) As Data                 '(0) にキーをセットして fnc商品_get
@@ -181,6 +182,7 @@ Namespace Global.clsSYOHN
                 udt.mintKIKAKCD5 = fncN(row, "KIKAKCD5")
                 udt.mintKIKAKCD6 = fncN(row, "KIKAKCD6")
                 udt.mintHINKUBN1 = fncN(row, "HINKUBN1")
+                udt.mintHINKUBN2 = fncN(row, "HINKUBN2")
             End If
             mudtSYOHN(0) = udt
             Return row IsNot Nothing

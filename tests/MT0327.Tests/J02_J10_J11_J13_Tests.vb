@@ -184,6 +184,21 @@ Public Class J13_CancelEndTests
     Inherits J02_J13_Base
 
     <Fact>
+    Public Sub ProcessingStoreStaysInTheLockedStoreBoxAtStartAndAfterF3()
+        Dim bytIni() As Byte = IO.File.ReadAllBytes(gstrIni)
+        Try
+            SetIni("Xml処理店舗", "2")
+            Dim frm As frmMT0327 = OpenMain()
+            Assert.Equal({"2", "二号店", "False"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text, frm.txtTenpo.Enabled.ToString})
+            Press(frm, Keys.F3)
+            Assert.Equal({"2", "二号店"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text})
+            frm.Close()
+        Finally
+            IO.File.WriteAllBytes(gstrIni, bytIni)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub F3ClearsTheScreenAndF1ClosesWritingTheSettingsBack()
         Dim bytIni() As Byte = IO.File.ReadAllBytes(gstrIni)
         Try

@@ -241,6 +241,12 @@ Public Class J12_LineEditTests
         Cell(frm, 2, "DKIN", "1300")                         '課税対象が変われば再計算
         Assert.Equal("330", frm.txtTAX.Text)
         Assert.Equal("4,130", frm.txtGoukei.Text)
+
+        frm.txtUnsou.Text = ""                               '運送費を消したまま F12
+        AnswerMessage(DialogResult.No)
+        AnswerMessage(DialogResult.Yes)
+        Press(frm, Keys.F12)
+        Assert.Equal("0", Dump("SELECT SORYO FROM SITZT WHERE KUBN = 1"))
         frm.Close()
     End Sub
 

@@ -61,12 +61,14 @@ Public Class J08_PrintFlagClearTests
         QueueBlackSlip(frm)
         cmd.Parameters.AddWithValue(":P0", 20261210)                '端末 2 の印刷待ち
         cmd.ExecuteNonQuery()
+        cmd.CommandText = cmd.CommandText.Replace("9, 9, 2, 2, 0)", "8, 8, 1, 2, 99999999)")        '削除日 99999999 も生きている
+        cmd.ExecuteNonQuery()
         AnswerMessage(DialogResult.No)
         PressShifted(frm, Keys.F3)
-        Assert.Equal({2, 2}, {Denpr(1, 1), Denpr(9, 2)})
+        Assert.Equal({2, 2, 2}, {Denpr(1, 1), Denpr(9, 2), Denpr(8, 1)})
         AnswerMessage(DialogResult.Yes)
         PressShifted(frm, Keys.F3)
-        Assert.Equal({0, 2}, {Denpr(1, 1), Denpr(9, 2)})
+        Assert.Equal({0, 2, 0}, {Denpr(1, 1), Denpr(9, 2), Denpr(8, 1)})
         Assert.Equal(2, glstMessages.Count)
         Assert.StartsWith("伝票印刷対象となっているデータを", glstMessages(1))
         frm.Close()

@@ -11,7 +11,7 @@ Public Class ReportRuleTests
         Dim frm As frmMT0327 = OpenMain()
         Dim doc As Document = Nothing
 
-        AddSlip(7001, 13, 1, 1)                                     '13 行 → 2 頁
+        AddSlip(7001, 14, 1, 1)                                     '14 行 → 2 頁
         AddSlip(7002, 1, 1, 1)                                      '1 行 → 頁番号なし
         AddSlip(7003, 1, 2, 1)                                      '他店舗・他端末は出ない
         AddSlip(7004, 1, 1, 2)
@@ -20,16 +20,31 @@ Public Class ReportRuleTests
 
         Assert.Equal(3, doc.Pages.Count)
         Assert.Equal({"1", "2", "3", "4", "5", "6", "7", "8", "9", "10", "11", "12"}, Texts(doc, 0, "txtLINE"))
-        Assert.Equal({"13"}, Texts(doc, 1, "txtLINE"))
+        Assert.Equal({"13", "14"}, Texts(doc, 1, "txtLINE"))                   '行番号は頁をまたいで続く
         Assert.Equal({"1"}, Texts(doc, 2, "txtLINE"))
         Assert.Equal({"7001", "7001", "7002"}, {0, 1, 2}.Select(Function(p) Texts(doc, p, "txtDENP").Single()))
         Assert.Equal({"1", "2"}, {0, 1}.Select(Function(p) Texts(doc, p, "txtPageNum").Single()))
         Assert.Empty(Texts(doc, 2, "txtPageNum"))
         Assert.Empty(Texts(doc, 2, "lblHifun"))
         Assert.Empty(Texts(doc, 0, "txtDiffDKEIN"))
-        '原価計 100+200+…+1300 = 9,100、返品計は赤伝 5001 の 1 行目 2,000 の 13 行分を符号反転して -26,000
-        Assert.Equal({"9,100", "-26,000", "35,100"}, {"txtTDKEI", "txtSumH_DKEIN", "txtDiffDKEIN"}.Select(Function(n) Texts(doc, 1, n).Single()))
+        '原価計 100+200+…+1400 = 10,500、返品計は赤伝 5001 の 1 行目 2,000 の 14 行分を符号反転して -28,000
+        Assert.Equal({"10,500", "-28,000", "38,500"}, {"txtTDKEI", "txtSumH_DKEIN", "txtDiffDKEIN"}.Select(Function(n) Texts(doc, 1, n).Single()))
         Assert.Equal({"100", "-2,000", "2,100"}, {"txtTDKEI", "txtSumH_DKEIN", "txtDiffDKEIN"}.Select(Function(n) Texts(doc, 2, n).Single()))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ReturnSlipPrintsItsDecimalQuantityNegated()
+        Dim frm As frmMT0327 = OpenMain()
+        Dim doc As Document = Nothing
+
+        AddSlip(7001, 1, 1, 1)
+        Exec("UPDATE SITZT SET KUBN = 2, TKOSU = 1.5 WHERE DENP = 7001")
+        Exec("UPDATE SITZM SET KUBN = 2, KOSU = 1.5 WHERE DENP = 7001")
+        gbln数量小数桁 = True                                        '数量小数桁のオプション
+        AnswerPreview(DialogResult.No, Sub(d) doc = d)
+        Press(frm, Keys.F9)
+        Assert.Equal({"-1.50", "-1.50"}, {"txtKOSU", "txtTKOSU"}.Select(Function(n) Texts(doc, 0, n).Single()))
         frm.Close()
     End Sub
 
