@@ -61,8 +61,7 @@ Public Class J08_PrintFlagClearTests
         QueueBlackSlip(frm)
         cmd.Parameters.AddWithValue(":P0", 20261210)                '端末 2 の印刷待ち
         cmd.ExecuteNonQuery()
-        cmd.CommandText = cmd.CommandText.Replace("9, 9, 2, 2, 0)", "8, 8, 1, 2, 99999999)")        '削除日 99999999 も生きている
-        cmd.ExecuteNonQuery()
+        Exec("INSERT INTO SITZT (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DDATE, DENP, SEQ, TNMTNO, DENPR, DELDATE) VALUES (1, :P0, 1, 1, 101, :P0, 8, 8, 1, 2, 99999999)", 20261210)    '削除日 99999999 も生きている
         AnswerMessage(DialogResult.No)
         PressShifted(frm, Keys.F3)
         Assert.Equal({2, 2, 2}, {Denpr(1, 1), Denpr(9, 2), Denpr(8, 1)})
