@@ -125,12 +125,12 @@ Public Class frmCM
 
     '_MeEvent
     '________________________
-    Private Sub txtComment1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCM1.Enter
+    Private Sub txtCM1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCM1.Enter
 
         lblMessage.Text = " コメント１ のコードを入力して下さい"
 
     End Sub
-    Private Sub txtComment2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCM2.Enter
+    Private Sub txtCM2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCM2.Enter
 
         lblMessage.Text = " コメント２ のコードを入力して下さい"
 

@@ -739,7 +739,7 @@ Partial Public Class frmMT0327
 
         ' Overwrites the file, using the system default ANSI encoding.
         Dim file As New System.IO.StreamWriter(gstrAPL_PATH & C_FILE_MyXML, False, System.Text.Encoding.Default)
-        Dim stJusyo As New System.Xml.Serialization.XmlSerializer(GetType(frmMT0327.XmlData))    'XmlData
+        Dim layoutSerializer As New System.Xml.Serialization.XmlSerializer(GetType(frmMT0327.XmlData))    'XmlData
 
         ' Items 2 to 11 of gudt項目 map to these fixed XML fields. Items 0 and 1 are not saved.
         mXml画面定義.Xml赤伝番号 = fncMake1Line(gudt項目(2))
@@ -753,7 +753,7 @@ Partial Public Class frmMT0327
         mXml画面定義.Xml伝票日付 = fncMake1Line(gudt項目(10))
         mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目(11))
 
-        stJusyo.Serialize(file, mXml画面定義)
+        layoutSerializer.Serialize(file, mXml画面定義)
 
         file.Close()
 

@@ -49,7 +49,7 @@ Partial Public Class frmMT0327
     ''' Mrsの移動前チェック
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub mrsSITZM_LeaveCell(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) Handles mrsMEISAI.LeaveCell
+    Private Sub mrsMEISAI_LeaveCell(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MLeaveCellEventArgs) Handles mrsMEISAI.LeaveCell
         Dim intCMR As Integer
         Dim blnSyncro矢印key As Boolean
         Dim intRet移動可 As Integer
@@ -87,7 +87,7 @@ Partial Public Class frmMT0327
     ''' </summary>
     ''' <remarks>
     ''' </remarks>
-    Private Sub mrsSITZM_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mrsMEISAI.Validated
+    Private Sub mrsMEISAI_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mrsMEISAI.Validated
         Dim blnHanni内 As Boolean = True
         Dim intCMR As Integer
         Dim intRet移動可 As Integer

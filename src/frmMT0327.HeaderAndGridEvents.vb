@@ -641,7 +641,7 @@ Partial Public Class frmMT0327
         End If
     End Sub
 
-    Private Sub mrsSITZM_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MCellNotifyEventArgs) Handles mrsMEISAI.CellNotify
+    Private Sub mrsMEISAI_CellNotify(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MCellNotifyEventArgs) Handles mrsMEISAI.CellNotify
         Dim intRow As Integer
 
         intRow = mrsMEISAI.ActiveMRowIndex
@@ -683,7 +683,7 @@ Partial Public Class frmMT0327
     ''' <summary>
     ''' A cell key left in mstrNextFocus redirects this edit to that cell once, then it is cleared.
     ''' </summary>
-    Private Sub mrsSITZM_EnterEdit(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
+    Private Sub mrsMEISAI_EnterEdit(ByVal sender As Object, ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
         Dim strKey As String
         mblnFlgMrsNG = False
         If mstrNextFocus <> "" Then
@@ -716,7 +716,7 @@ Partial Public Class frmMT0327
         Call CntFP.cntsubFP_Disp(5)
     End Sub
 
-    Private Sub mrsSITZM_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
+    Private Sub mrsMEISAI_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mrsMEISAI.KeyDown
         Dim lngNo As Long
         Dim intRow As Integer
 

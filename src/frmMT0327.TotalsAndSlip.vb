@@ -136,13 +136,13 @@ Partial Public Class frmMT0327
     End Sub
     '小計ROW(1)
     Private Sub subTotal_ALL()
-        Dim intKOSU As Integer
+        Dim intTDKEI As Integer
         Dim intTAX As Integer
         Dim intGOUKEI As Integer
 
         Dim intUNCHIN As Integer
 
-        intKOSU = 0
+        intTDKEI = 0
         intTAX = 0
 
         intUNCHIN = 0
@@ -162,13 +162,12 @@ Partial Public Class frmMT0327
                 .txtTAX.Text = "0"
             End If
 
-            intKOSU = fncCheck_CInt(.lblTDkei.Text)
+            intTDKEI = fncCheck_CInt(.lblTDkei.Text)
             intUNCHIN = fncCheck_CInt(.txtUnsou.Text)
             intTAX = fncCheck_CInt(.txtTAX.Text)
 
-            ' Although named for quantity, intKOSU holds the cost total read from lblTDkei, so the
-            ' grand total is cost plus tax plus shipping.
-            intGOUKEI = intKOSU + intTAX + intUNCHIN
+            ' The grand total is the cost total read from lblTDkei plus tax plus shipping.
+            intGOUKEI = intTDKEI + intTAX + intUNCHIN
 
             ' In new mode txtGoukei is refreshed only when gblnUse is True, but mint総合計額 is always
             ' set.
@@ -209,15 +208,15 @@ Partial Public Class frmMT0327
 
     Private Function fncMake仕入Data(ByVal enmMode As 処理Mode) As Integer
         Dim I As Integer
-        Dim i仕入No As Integer
+        Dim intTenpo As Integer
         Dim lng仕入_Cnt As Integer = 0
 
         Dim lis仕入M As New List(Of clsSITZ.ClsSITZ.Data_M)
         ' Key division 1 marks the slip written here; the linked return slip is read with KUBN =
         ' 2.
-        Dim int仕入伝票数 As Integer = 1    '判別用、後の内容は無い
+        Dim int仕入区分 As Integer = 1    '判別用、後の内容は無い
 
-        i仕入No = fncCheck_CInt(Me.txtTenpo.Text)
+        intTenpo = fncCheck_CInt(Me.txtTenpo.Text)
         Call subTotal_Mrs()
 
         ' Every detail row receives the first row's value, so row 1 must exist.
@@ -237,8 +236,8 @@ Partial Public Class frmMT0327
         '履歴はSITZから作る
         With gobjSITZ
             .mudtKey.intS_DATE = fncCheck_CInt(txtSDate.Text)
-            .mudtKey.intTENPO = CType(i仕入No, Integer)
-            .mudtKey.intKUBN = int仕入伝票数
+            .mudtKey.intTENPO = CType(intTenpo, Integer)
+            .mudtKey.intKUBN = int仕入区分
             .mudtKey.intSIIRE = fncCheck_CInt(txtSiire.Text)
             .mudtKey.intDDATE = fncCheck_CInt(txtDDate.Text)
             .mudtKey.intDENP = fncCheck_CInt(txtDenp.Text)
@@ -257,7 +256,7 @@ Partial Public Class frmMT0327
                     AndAlso gudtMeisai(I + 1).intERR = 0 Then
                 ' A negative count ends the loop, leaving later rows without the updates below,
                 ' and that count becomes the function result.
-                lng仕入_Cnt = fncAdd仕入バラ(gudtMeisai(I + 1), lis仕入M, i仕入No)
+                lng仕入_Cnt = fncAdd仕入バラ(gudtMeisai(I + 1), lis仕入M, intTenpo)
                 If lng仕入_Cnt < 0 Then
                     Exit For
                 End If

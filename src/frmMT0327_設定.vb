@@ -40,7 +40,7 @@ Public Class frmMT0327_設定
         mrbn(9) = rbn10
         mrbn(10) = rbn11
         mrbn(11) = rbn12
-        mrbn(F実行) = rbn11
+        mrbn(12) = rbn11
         mrbn(13) = rbn12
         mrbn(14) = rbn13
 
@@ -54,7 +54,7 @@ Public Class frmMT0327_設定
         mcboUse(9) = cmbUse10
         mcboUse(10) = cmbUse11
         mcboUse(11) = cmbUse12
-        mcboUse(F実行) = cmbUse11
+        mcboUse(12) = cmbUse11
         mcboUse(13) = cmbUse12
         mcboUse(14) = cmbUse13
 
@@ -68,7 +68,7 @@ Public Class frmMT0327_設定
         mcboInit(9) = cmbInit10
         mcboInit(10) = cmbInit11
         mcboInit(11) = cmbInit12
-        mcboInit(F実行) = cmbInit11
+        mcboInit(12) = cmbInit11
         mcboInit(13) = cmbInit12
         mcboInit(14) = cmbInit13
 
@@ -82,7 +82,7 @@ Public Class frmMT0327_設定
         mtxtValue(9) = txtValue10
         mtxtValue(10) = txtValue11
         mtxtValue(11) = txtValue12
-        mtxtValue(F実行) = txtValue11
+        mtxtValue(12) = txtValue11
         mtxtValue(13) = txtValue12
         mtxtValue(14) = txtValue13
 
@@ -135,7 +135,7 @@ Public Class frmMT0327_設定
         Call sub処理開始()
     End Sub
 
-    Private Sub FrmMT1205_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmMT0327_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Dim I As Integer
         If e.KeyCode >= System.Windows.Forms.Keys.F1 And e.KeyCode <= System.Windows.Forms.Keys.F12 Then
             ' Keys.F1 to Keys.F12 are consecutive, so F1 maps to 1 and F12 to 12. Other keys are
@@ -146,7 +146,7 @@ Public Class frmMT0327_設定
 
     End Sub
 
-    Private Sub frmMT0327_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub frmMT0327_設定_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
     End Sub
 

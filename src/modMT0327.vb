@@ -1117,7 +1117,7 @@ Module modMT0327
 
             intKUBN = CInt(row("KUBN"))
             'マイナス伝票の場合符号を反転する
-            If intKUBN = 2 OrElse intKUBN = F実行 Then
+            If intKUBN = 2 OrElse intKUBN = 12 Then
                 row("KOSU") = -1 * CDec(row("KOSU"))
                 row("DKEIN") = -1 * CDec(row("DKEIN"))
                 row("UKEIN") = -1 * CDec(row("UKEIN"))

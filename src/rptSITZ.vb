@@ -183,7 +183,7 @@ Public Class rptSITZ
     ''' whenever its field value changes, so the source rows must come sorted in this same order.
     ''' Otherwise one slip splits into several.
     ''' </summary>
-    Private Sub rptMT0401_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub rptSITZ_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
         With GroupHeader1
             .DataField = "KUBN"
             .GroupKeepTogether = DataDynamics.ActiveReports.GroupKeepTogether.All
@@ -275,7 +275,7 @@ Public Class rptSITZ
     Private Sub rptSITZ_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
     End Sub
 
-    Private Sub GroupHeader1_BeforePrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupHeader1.Format
+    Private Sub GroupHeader1_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupHeader1.Format
     End Sub
 
     ''' <summary>
