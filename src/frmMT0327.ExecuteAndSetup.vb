@@ -276,7 +276,7 @@ Partial Public Class frmMT0327
         If False = txtGoukei.ReadOnly Then
             If e.KeyCode = Keys.Enter Then
                 ' Enter on an editable total jumps to the F12 (実行) key.
-                Call Me.CntFP.cntsubFP_Focus(12)
+                Call Me.CntFP.cntsubFP_Focus(F12_実行)
             End If
         End If
     End Sub
@@ -416,16 +416,16 @@ Partial Public Class frmMT0327
             .txtDenp.Tag = KeyCtrl.伝票番号
             ' Indices 2–11 match gudt項目 and the KeyCtrl tags, so mctrlKey must already reach index
             ' 11.
-            mctrlKey(2) = .txtH_Denp
-            mctrlKey(3) = .chkPrint
-            mctrlKey(4) = .txtTenpo
-            mctrlKey(5) = .txtSiire
-            mctrlKey(6) = .txtBiko
-            mctrlKey(7) = .txtTanto
-            mctrlKey(8) = .txtRatio
-            mctrlKey(9) = .txtSDate
-            mctrlKey(10) = .txtDDate
-            mctrlKey(11) = .txtDenp
+            mctrlKey(KeyCtrl.赤伝番号) = .txtH_Denp
+            mctrlKey(KeyCtrl.伝票印刷) = .chkPrint
+            mctrlKey(KeyCtrl.店舗) = .txtTenpo
+            mctrlKey(KeyCtrl.仕入先) = .txtSiire
+            mctrlKey(KeyCtrl.備考) = .txtBiko
+            mctrlKey(KeyCtrl.担当者) = .txtTanto
+            mctrlKey(KeyCtrl.掛率) = .txtRatio
+            mctrlKey(KeyCtrl.処理日付) = .txtSDate
+            mctrlKey(KeyCtrl.伝票日付) = .txtDDate
+            mctrlKey(KeyCtrl.伝票番号) = .txtDenp
 
         End With
 
@@ -526,7 +526,7 @@ Partial Public Class frmMT0327
 
 
             '初期設定
-            For ii = 1 To 24
+            For ii = 1 To C_MAX_Fkey
                 ' blnFkeyUse must reach index 24. Index 0 is not copied.
                 blnFkeyUse(ii) = .mcntFPintF_FUNC(ii)
             Next ii
@@ -607,34 +607,34 @@ Partial Public Class frmMT0327
 
         Dim strData() As String
         strData = Split(mXml画面定義.Xml赤伝番号, ",")
-        Call sub各項目定義変換処理(strData, 2)
+        Call sub各項目定義変換処理(strData, KeyCtrl.赤伝番号)
 
         strData = Split(mXml画面定義.Xml伝票印刷, ",")
-        Call sub各項目定義変換処理(strData, 3)
+        Call sub各項目定義変換処理(strData, KeyCtrl.伝票印刷)
 
         strData = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(strData, 4)
+        Call sub各項目定義変換処理(strData, KeyCtrl.店舗)
 
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        Call sub各項目定義変換処理(strData, 5)
+        Call sub各項目定義変換処理(strData, KeyCtrl.仕入先)
 
         strData = Split(mXml画面定義.Xml備考, ",")
-        Call sub各項目定義変換処理(strData, 6)
+        Call sub各項目定義変換処理(strData, KeyCtrl.備考)
 
         strData = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(strData, 7)
+        Call sub各項目定義変換処理(strData, KeyCtrl.担当者)
 
         strData = Split(mXml画面定義.Xml掛率, ",")
-        Call sub各項目定義変換処理(strData, 8)
+        Call sub各項目定義変換処理(strData, KeyCtrl.掛率)
 
         strData = Split(mXml画面定義.Xml処理日付, ",")
-        Call sub各項目定義変換処理(strData, 9)
+        Call sub各項目定義変換処理(strData, KeyCtrl.処理日付)
 
         strData = Split(mXml画面定義.Xml伝票日付, ",")
-        Call sub各項目定義変換処理(strData, 10)
+        Call sub各項目定義変換処理(strData, KeyCtrl.伝票日付)
 
         strData = Split(mXml画面定義.Xml伝票番号, ",")
-        Call sub各項目定義変換処理(strData, 11)
+        Call sub各項目定義変換処理(strData, KeyCtrl.伝票番号)
     End Sub
 
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
@@ -662,16 +662,16 @@ Partial Public Class frmMT0327
     Private Sub sub画面項目セット処理()
 
         With Me
-            Call subSet画面項目属性(2, .lblH_Denp, .txtH_Denp)
-            Call subSet画面項目属性(3, Nothing, .chkPrint)
-            Call subSet画面項目属性(4, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
-            Call subSet画面項目属性(5, .lblSiireCD, .txtSiire, .lblSiireNM)
-            Call subSet画面項目属性(6, .lblBiko, .txtBiko)
-            Call subSet画面項目属性(7, .lblTantoCD, .txtTanto, .lblTantoNM)
-            Call subSet画面項目属性(8, Nothing, .txtRatio)
-            Call subSet画面項目属性(9, .lblSDate, .txtSDate)
-            Call subSet画面項目属性(10, .lblDDate, .txtDDate)
-            Call subSet画面項目属性(11, .lblDenp, .txtDenp)
+            Call subSet画面項目属性(KeyCtrl.赤伝番号, .lblH_Denp, .txtH_Denp)
+            Call subSet画面項目属性(KeyCtrl.伝票印刷, Nothing, .chkPrint)
+            Call subSet画面項目属性(KeyCtrl.店舗, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
+            Call subSet画面項目属性(KeyCtrl.仕入先, .lblSiireCD, .txtSiire, .lblSiireNM)
+            Call subSet画面項目属性(KeyCtrl.備考, .lblBiko, .txtBiko)
+            Call subSet画面項目属性(KeyCtrl.担当者, .lblTantoCD, .txtTanto, .lblTantoNM)
+            Call subSet画面項目属性(KeyCtrl.掛率, Nothing, .txtRatio)
+            Call subSet画面項目属性(KeyCtrl.処理日付, .lblSDate, .txtSDate)
+            Call subSet画面項目属性(KeyCtrl.伝票日付, .lblDDate, .txtDDate)
+            Call subSet画面項目属性(KeyCtrl.伝票番号, .lblDenp, .txtDenp)
 
         End With
 
@@ -710,7 +710,7 @@ Partial Public Class frmMT0327
                 lblコメント.Visible = True
             End If
             ' Index 5 (仕入先) also shows the total label.
-            If intI = 5 Then
+            If intI = KeyCtrl.仕入先 Then
                 lblSOUGAKU.Visible = True
             End If
         End If

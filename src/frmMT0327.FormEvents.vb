@@ -263,7 +263,7 @@ Partial Public Class frmMT0327
 
             ' 99999 marks the managing store, which may pick any store. Any other value fixes the
             ' store and disables the store controls.
-            If gintIni処理店舗 <> 99999 Then
+            If gintIni処理店舗 <> C_本部店舗 Then
                 Me.txtTenpo.Text = gintIni処理店舗.ToString
                 txtTenpo.Enabled = False
                 lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
@@ -326,7 +326,7 @@ Partial Public Class frmMT0327
         Dim intI As Integer     'ループ育成
 
         '使用可能なファンクションキーボタンのセット(台帳入力有)
-        For intI = 1 To 24
+        For intI = 1 To C_MAX_Fkey
             ' Slots 1 to 24 match F1 to F24.
             CntFP.mcntFPintF_FUNC(intI) = mblnFkeyUse(intI)
         Next
@@ -376,7 +376,7 @@ Partial Public Class frmMT0327
                 '各テキストの属性設定
 
                 If .pnlKey.Enabled = False Then .pnlKey.Enabled = True
-                If gintIni処理店舗 = 99999 Then     '管理店舗の時のみ
+                If gintIni処理店舗 = C_本部店舗 Then     '管理店舗の時のみ
                     If .txtTenpo.Enabled = False Then .txtTenpo.Enabled = True
                     If .cboTenpo.Enabled = False Then .cboTenpo.Enabled = True ' 20140123 追加
                 End If
@@ -406,7 +406,7 @@ Partial Public Class frmMT0327
             mblnFkeyUse(F9_印刷) = True
             mblnFkeyUse(F11_検索) = True
             mblnFkeyUse(F12_実行) = False
-            mblnFkeyUse(F13_赤黒変換) = True
+            mblnFkeyUse(F13_担当者) = True
             mblnFkeyUse(F17_設定) = True
             mblnFkeyUse(F5_前検索) = False
 
@@ -452,9 +452,9 @@ Partial Public Class frmMT0327
 
             Case Keys.F1 To Keys.F24
 
-                ' Keys.F1 is &H70, so subtracting &H6F turns F1..F24 into 1..24, the numbering
-                ' used by mblnFkeyUse and the F-key constants. For example, F12 (&H7B) becomes 12.
-                CntFP.cntFkey_Down_Chk(e.KeyCode - (&H70 - 1))
+                ' Subtracting Keys.F1 - 1 turns F1..F24 into 1..24, the numbering used by
+                ' mblnFkeyUse and the F-key constants. For example, F12 becomes 12.
+                CntFP.cntFkey_Down_Chk(e.KeyCode - (Keys.F1 - 1))
 
             Case Keys.Up        '↑ボタン
 
@@ -506,7 +506,7 @@ Partial Public Class frmMT0327
         Else
             Select Case intI
                 ' For F1, F3 and F13, the exit check is switched off and mblnChk_Cancel is set.
-                Case F1_終了, F3_取消, F13_赤黒変換
+                Case F1_終了, F3_取消, F13_担当者
                     NnsTextBox.NnsTextBox.NnsExitCheckSh = False
                     mblnChk_Cancel = True
 
@@ -661,7 +661,7 @@ Partial Public Class frmMT0327
                 ' mblnAction実行 is True only for the duration of the run.
                 mblnAction実行 = False
 
-            Case F13_赤黒変換
+            Case F13_担当者
                 mblnChk_Cancel = False
                 fnc検索ByMasterGet(-14, Nothing)
                 CntFP.cntsubFP_Disp(1)
@@ -720,7 +720,7 @@ Partial Public Class frmMT0327
                 subSetFocus_KeyControl()
 
             ' F24 only re-enables F12.
-            Case F24_前頁       'ADD 2013/04/02
+            Case F24_実行表示       'ADD 2013/04/02
                 mblnFkeyUse(F12_実行) = True
                 subFkey_Function()
 
@@ -742,16 +742,16 @@ Partial Public Class frmMT0327
         Dim layoutSerializer As New System.Xml.Serialization.XmlSerializer(GetType(frmMT0327.XmlData))    'XmlData
 
         ' Items 2 to 11 of gudt項目 map to these fixed XML fields. Items 0 and 1 are not saved.
-        mXml画面定義.Xml赤伝番号 = fncMake1Line(gudt項目(2))
-        mXml画面定義.Xml伝票印刷 = fncMake1Line(gudt項目(3))
-        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目(4))
-        mXml画面定義.Xml仕入先 = fncMake1Line(gudt項目(5))
-        mXml画面定義.Xml備考 = fncMake1Line(gudt項目(6))
-        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目(7))
-        mXml画面定義.Xml掛率 = fncMake1Line(gudt項目(8))    '20070327
-        mXml画面定義.Xml処理日付 = fncMake1Line(gudt項目(9))
-        mXml画面定義.Xml伝票日付 = fncMake1Line(gudt項目(10))
-        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目(11))
+        mXml画面定義.Xml赤伝番号 = fncMake1Line(gudt項目(KeyCtrl.赤伝番号))
+        mXml画面定義.Xml伝票印刷 = fncMake1Line(gudt項目(KeyCtrl.伝票印刷))
+        mXml画面定義.Xml店舗 = fncMake1Line(gudt項目(KeyCtrl.店舗))
+        mXml画面定義.Xml仕入先 = fncMake1Line(gudt項目(KeyCtrl.仕入先))
+        mXml画面定義.Xml備考 = fncMake1Line(gudt項目(KeyCtrl.備考))
+        mXml画面定義.Xml担当者 = fncMake1Line(gudt項目(KeyCtrl.担当者))
+        mXml画面定義.Xml掛率 = fncMake1Line(gudt項目(KeyCtrl.掛率))    '20070327
+        mXml画面定義.Xml処理日付 = fncMake1Line(gudt項目(KeyCtrl.処理日付))
+        mXml画面定義.Xml伝票日付 = fncMake1Line(gudt項目(KeyCtrl.伝票日付))
+        mXml画面定義.Xml伝票番号 = fncMake1Line(gudt項目(KeyCtrl.伝票番号))
 
         layoutSerializer.Serialize(file, mXml画面定義)
 
@@ -825,7 +825,7 @@ Partial Public Class frmMT0327
                 mblnFkeyUse(F9_印刷) = False
                 mblnFkeyUse(F11_検索) = False
                 mblnFkeyUse(F12_実行) = True
-                mblnFkeyUse(F13_赤黒変換) = False
+                mblnFkeyUse(F13_担当者) = False
                 mblnFkeyUse(F17_設定) = False
 
             Case 処理Mode.変更, 処理Mode.削除      '1, 3
@@ -838,7 +838,7 @@ Partial Public Class frmMT0327
                 mblnFkeyUse(F9_印刷) = True
                 mblnFkeyUse(F11_検索) = False
                 mblnFkeyUse(F12_実行) = True
-                mblnFkeyUse(F13_赤黒変換) = False
+                mblnFkeyUse(F13_担当者) = False
                 mblnFkeyUse(F17_設定) = False
 
         End Select

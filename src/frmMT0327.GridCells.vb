@@ -33,7 +33,7 @@ Partial Public Class frmMT0327
                 ' gintOutLabel whatever it is.
                 If frmLabelList.gintOutLabel > 0 Then
                     mrsMEISAI.ActiveCell.Text = frmLabelList.gintOutLabel.ToString
-                    mrsMEISAI.KeyAction(CType(22, GrapeCity.Win.ElTabelle.MKeyAction))
+                    mrsMEISAI.KeyAction(GrapeCity.Win.ElTabelle.MKeyAction.NextCell)
                 End If
                 fncShowMaster = frmLabelList.gintOutLabel
 
@@ -58,7 +58,7 @@ Partial Public Class frmMT0327
         intCMR = mrsMEISAI.ActiveMRowIndex
         blnSyncro矢印key = False
 
-        If e.MoveStatus <> 10 Then
+        If e.MoveStatus <> GrapeCity.Win.ElTabelle.MMoveStatus.MouseClick Then
             blnSyncro矢印key = True
         End If
 

@@ -197,21 +197,21 @@ Partial Public Class frmMT0327
     Private Sub subInit_KeyControl(ByVal bln初期化 As Boolean)
         Dim ii As Integer
 
-        For ii = 2 To 11
+        For ii = KeyCtrl.赤伝番号 To KeyCtrl.伝票番号
             If 0 < gudt項目(ii).intInit Or bln初期化 = True Then
                 ' Set before each field is changed so that a fncGetNM check fired by the change
                 ' returns 0 without a lookup.
                 mblnChk_Cancel = True                           '1.0.3.5
                 Select Case ii
-                    Case 3
+                    Case KeyCtrl.伝票印刷
 
                         ' The string is converted to Boolean implicitly, so it must be "True",
                         ' "False" or a number, nonzero meaning checked; other text raises
                         ' InvalidCastException.
                         Me.chkPrint.Checked = gudt項目(ii).strNewSet
 
-                    Case 4                       '1.1.3.1
-                        If gintIni処理店舗 <> 99999 Then
+                    Case KeyCtrl.店舗                '1.1.3.1
+                        If gintIni処理店舗 <> C_本部店舗 Then
                             mctrlKey(ii).Text = gintIni処理店舗.ToString
 
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
@@ -224,16 +224,16 @@ Partial Public Class frmMT0327
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
                         End If
 
-                    Case 5
+                    Case KeyCtrl.仕入先
                         mctrlKey(ii).Text = gudt項目(ii).strNewSet
                         Me.lblSiireNM.Text = ""
                         Me.lblSOUGAKU.Text = ""
 
-                    Case 7                        '1.0.4.6
+                    Case KeyCtrl.担当者              '1.0.4.6
                         mctrlKey(ii).Text = glngIni担当者.ToString
                         Me.lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, glngIni担当者)
 
-                    Case 9, 10
+                    Case KeyCtrl.処理日付, KeyCtrl.伝票日付
 
                         ' Any nonzero setting gives today's date whatever its value; for example
                         ' "1" gives today as yyyy/MM/dd, and "0" leaves the field blank.
@@ -261,19 +261,19 @@ Partial Public Class frmMT0327
 
         ' Keeps the control losing focus from running its name check while focus is moved.
         mblnChk_Cancel = True           '1.0.3.5
-        For ii = 2 To 11
+        For ii = KeyCtrl.赤伝番号 To KeyCtrl.伝票番号
             If 0 < gudt項目(ii).intFocus Then
                 If mctrlKey(ii).Enabled = True Then
                     mctrlKey(ii).Focus()
                 Else
-                    mctrlKey(5).Focus()      '1.1.3.4
+                    mctrlKey(KeyCtrl.仕入先).Focus()      '1.1.3.4
                 End If
                 mblnChk_Cancel = False      '1.0.3.5
                 Exit Sub
             End If
 
         Next
-        mctrlKey(2).Focus()
+        mctrlKey(KeyCtrl.赤伝番号).Focus()
         mblnChk_Cancel = False      '1.0.3.5
     End Sub
 
@@ -286,23 +286,23 @@ Partial Public Class frmMT0327
         Dim ii As Integer
         Dim strMsg As String = ""
 
-        For ii = 4 To 11
+        For ii = KeyCtrl.店舗 To KeyCtrl.伝票番号
             ' Slot 6 is not a required field.
-            If ii = 6 Then Continue For                               '1.1.1.4 (SQL Error 1856)
+            If ii = KeyCtrl.備考 Then Continue For                               '1.1.1.4 (SQL Error 1856)
 
             If mctrlKey(ii).Text = "" Then
                 Select Case ii
-                    Case 4
+                    Case KeyCtrl.店舗
                         strMsg = "店舗番号の入力がありません"
-                    Case 5
+                    Case KeyCtrl.仕入先
                         strMsg = "仕入先の入力がありません"
-                    Case 7
+                    Case KeyCtrl.担当者
                         strMsg = "担当者の入力がありません"
-                    Case 9
+                    Case KeyCtrl.処理日付
                         strMsg = "処理日の入力がありません"
-                    Case 10
+                    Case KeyCtrl.伝票日付
                         strMsg = "伝票日付の入力がありません"
-                    Case 11           '1.0.3.1
+                    Case KeyCtrl.伝票番号    '1.0.3.1
                         strMsg = "伝票番号の入力がありません"
                 End Select
                 Exit For
@@ -320,12 +320,12 @@ Partial Public Class frmMT0327
         ' The texts are non-empty here, but CInt raises an error if they are not numeric.
         If fncGetNM_MyTable(gdtbTENPO, CInt(txtTenpo.Text)) = "未登録" Then
             strMsg = "店舗番号の登録がありません"
-            ii = 4
+            ii = KeyCtrl.店舗
         End If
         If strMsg = "" Then
             If fncGetNM_MyTable(gdtbSIIRE, CInt(txtSiire.Text)) = "未登録" Then
                 strMsg = "仕入先の登録がありません"
-                ii = 5
+                ii = KeyCtrl.仕入先
             End If
         End If
         ' When gintJan1Type is 1 the supplier code may not exceed 999. This check runs even after
@@ -333,14 +333,14 @@ Partial Public Class frmMT0327
         If gintJan1Type = 1 Then
             If Val(txtSiire.Text) > 999 Then
                 strMsg = "仕入先は ３桁 までです"
-                ii = 5
+                ii = KeyCtrl.仕入先
             End If
         End If
 
         If strMsg = "" Then
             If fncGetNM_MyTable(gdtbTANTO, CInt(txtTanto.Text)) = "未登録" Then
                 strMsg = "担当者番号の登録がありません"
-                ii = 7
+                ii = KeyCtrl.担当者
             End If
         End If
 
@@ -353,7 +353,7 @@ Partial Public Class frmMT0327
         End If
 
         ' A slip number of 0 fails without a message.
-        If CInt(mctrlKey(11).Text.Trim) = 0 Then Return False               '1.0.3.5
+        If CInt(mctrlKey(KeyCtrl.伝票番号).Text.Trim) = 0 Then Return False               '1.0.3.5
 
         fncCheck_HeddaKeyValue = True
     End Function

@@ -636,7 +636,7 @@ Partial Public Class frmMT0327
 
             CntFP.mcntFPstrMsg = " F12実行で、この伝票を削除します。"
             CntFP.cntsubFP_Disp(5)
-            CntFP.cntsubFP_Focus(12)
+            CntFP.cntsubFP_Focus(F12_実行)
         End If
 
     End Sub

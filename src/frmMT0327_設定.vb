@@ -2,7 +2,7 @@ Option Explicit On
 
 Public Class frmMT0327_設定
     'ファンクションキー用
-    Dim Fkey(24) As Boolean
+    Dim Fkey(C_MAX_Fkey) As Boolean
 
     Private Const F終了 As Integer = 1          ' F1:終了
     Private Const F中止 As Integer = 3          ' F3:中止
@@ -126,7 +126,7 @@ Public Class frmMT0327_設定
 
         'Fキーの状態を保存
         Dim I As Integer
-        For I = 1 To 24
+        For I = 1 To C_MAX_Fkey
             Fkey(I) = CntFP.mcntFPintF_FUNC(I)
         Next
         Call CntFP.cntsubFP_Disp(1)
@@ -165,7 +165,7 @@ Public Class frmMT0327_設定
     ' Date          :　
     '----------------------------------------------------------------------------------------
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
-        If e = 1 Then
+        If e = F終了 Then
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Me.Close()
         ElseIf e = F中止 Then
@@ -196,7 +196,7 @@ Public Class frmMT0327_設定
     Private Sub subLoad設定()
         Dim I As Integer
         ' Only slots 2 to 11 are loaded here, and slots 12 to 14 are not touched.
-        For I = 2 To 11
+        For I = KeyCtrl.赤伝番号 To KeyCtrl.伝票番号
             '使う(1:使う 0:使わない)
             subSetComboBox(mcboUse(I), gudt項目(I).intLevel)
             subSetComboBox(mcboInit(I), gudt項目(I).intInit)
@@ -205,9 +205,9 @@ Public Class frmMT0327_設定
             ' Slots 4 and 7 show the ini store and staff values instead of strNewSet. Saving then
             ' writes that text back into strNewSet.
             Select Case I
-                Case 4
+                Case KeyCtrl.店舗
                     mtxtValue(I).Text = gintIni処理店舗.ToString
-                Case 7
+                Case KeyCtrl.担当者
                     mtxtValue(I).Text = glngIni担当者.ToString
                 Case Else
                     mtxtValue(I).Text = gudt項目(I).strNewSet
@@ -245,7 +245,7 @@ Public Class frmMT0327_設定
             Return False
         End If
 
-        For I = 2 To 11
+        For I = KeyCtrl.赤伝番号 To KeyCtrl.伝票番号
             With gudt項目(I)
                 '使う(0:なし 1:あり)
                 .intLevel = mcboUse(I).SelectedIndex Xor 1

@@ -14,10 +14,10 @@ Module modMyTool
     Public Const F9_印刷 As Integer = 9
     Public Const F11_検索 As Integer = 11
     Public Const F12_実行 As Integer = 12
-    Public Const F13_赤黒変換 As Integer = 13
+    Public Const F13_担当者 As Integer = 13
     Public Const F15_印刷済解除 As Integer = 15
     Public Const F17_設定 As Integer = 17
-    Public Const F24_前頁 As Integer = 24
+    Public Const F24_実行表示 As Integer = 24
 
     'マスター一覧 (列 CD, NM : コンボと同じ並び)
     Public gdtbTENPO As DataTable = Nothing     '店舗
