@@ -204,9 +204,9 @@ Public Class frmCM
 
             ' If CM1 was found or left at 0, the unknown code must be CM2.
             If blnCM1 = False And txtCM1.Text <> "0" Then
-                Me.ActiveControl = CType(txtCM1, TextBox)
+                Me.ActiveControl = txtCM1
             Else
-                Me.ActiveControl = CType(txtCM2, TextBox)
+                Me.ActiveControl = txtCM2
             End If
 
             Return False

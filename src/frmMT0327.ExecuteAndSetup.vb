@@ -639,23 +639,20 @@ Partial Public Class frmMT0327
 
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
         ' 各項目の定義データ
-        Dim intK As Integer
-        intK = intI
-
         ' Each definition needs at least nine comma fields with numeric fields 1–5. Otherwise this
         ' throws, and the caller ends the program.
-        gudt項目(intK).strName = strData(0)
+        gudt項目(intI).strName = strData(0)
 
-        gudt項目(intK).intLevel = CInt(strData(1))
-        gudt項目(intK).intInit = CInt(strData(2))
-        gudt項目(intK).intIndex = CInt(strData(3))
-        gudt項目(intK).intTabStop = CInt(strData(4))
-        gudt項目(intK).intFocus = CInt(strData(5))
+        gudt項目(intI).intLevel = CInt(strData(1))
+        gudt項目(intI).intInit = CInt(strData(2))
+        gudt項目(intI).intIndex = CInt(strData(3))
+        gudt項目(intI).intTabStop = CInt(strData(4))
+        gudt項目(intI).intFocus = CInt(strData(5))
         ' Trim removes the PadLeft(8) padding that fncMake1Line adds.
-        gudt項目(intK).strNewSet = strData(6).Trim
+        gudt項目(intI).strNewSet = strData(6).Trim
 
-        gudt項目(intK).strMemo1 = strData(7).Trim.TrimEnd
-        gudt項目(intK).strMemo2 = strData(8).TrimEnd
+        gudt項目(intI).strMemo1 = strData(7).Trim.TrimEnd
+        gudt項目(intI).strMemo2 = strData(8).TrimEnd
 
     End Sub
 
@@ -691,21 +688,19 @@ Partial Public Class frmMT0327
             lblコメント.Visible = False
         End If
 
-        Dim intK As Integer = intI
-
-        If gudt項目(intK).intLevel > 0 Then
+        If gudt項目(intI).intLevel > 0 Then
             If Not lbl項目名 Is Nothing Then
                 lbl項目名.Visible = True
             End If
 
             WelvolorTxt.Visible = True
             If Not lbl項目名 Is Nothing Then
-                lbl項目名.Text = Trim(gudt項目(intK).strName)
+                lbl項目名.Text = Trim(gudt項目(intI).strName)
             End If
 
-            WelvolorTxt.TabIndex = gudt項目(intK).intIndex
+            WelvolorTxt.TabIndex = gudt項目(intI).intIndex
             ' Any nonzero tab-stop value enables tabbing.
-            WelvolorTxt.TabStop = (gudt項目(intK).intTabStop <> 0)
+            WelvolorTxt.TabStop = (gudt項目(intI).intTabStop <> 0)
             If Not lblコメント Is Nothing Then
                 lblコメント.Visible = True
             End If
@@ -732,8 +727,6 @@ Partial Public Class frmMT0327
     End Sub
 
     Private Sub txtH_Denp_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtH_Denp.KeyDown
-        Dim sql As String = ""
-
         If e.KeyCode <> Keys.Enter Then
             Exit Sub
         End If

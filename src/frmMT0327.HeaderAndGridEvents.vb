@@ -437,7 +437,7 @@ Partial Public Class frmMT0327
         End If
 
         cntl = CType(sender, Control)
-        intTag = CInt(CType(sender, Control).Tag)
+        intTag = CInt(cntl.Tag)
 
         CntFP.mcntFPstrMsg = gudt項目(intTag).strMemo1
         Call CntFP.cntsubFP_Disp(5)

@@ -111,10 +111,10 @@ Partial Public Class frmMT0327
         gudtGoukei.decTUKEIN = lngukein
         gudtGoukei.decNEBIKI = 0
         ' A blank txtUnsou (cleared, then F12) counts as 0, like the tax below.
-        gudtGoukei.decSORYO = CType(fncCheck_CLng(Me.txtUnsou.Text), Decimal)
+        gudtGoukei.decSORYO = fncCheck_CLng(Me.txtUnsou.Text)
         ' The saved tax comes from the text box, not from decOldT, so a hand-entered amount is
         ' what gets stored.
-        gudtGoukei.decTAXKIN = CType(fncCheck_CLng(Me.txtTAX.Text), Decimal)
+        gudtGoukei.decTAXKIN = fncCheck_CLng(Me.txtTAX.Text)
 
         gudtGoukei.decTKKEI = gudtGoukei.decTDKEI
         gudtGoukei.decTKKEIS = gudtGoukei.decTDKEIS
@@ -154,11 +154,11 @@ Partial Public Class frmMT0327
                 .lblTDkei.Text = "0"
             End If
 
-            If CType(.txtUnsou.Text, String) = "" Then
+            If .txtUnsou.Text = "" Then
                 .txtUnsou.Text = "0"
             End If
 
-            If CType(.txtTAX.Text, String) = "" Then
+            If .txtTAX.Text = "" Then
                 .txtTAX.Text = "0"
             End If
 
@@ -236,7 +236,7 @@ Partial Public Class frmMT0327
         '履歴はSITZから作る
         With gobjSITZ
             .mudtKey.intS_DATE = fncCheck_CInt(txtSDate.Text)
-            .mudtKey.intTENPO = CType(intTenpo, Integer)
+            .mudtKey.intTENPO = intTenpo
             .mudtKey.intKUBN = int仕入区分
             .mudtKey.intSIIRE = fncCheck_CInt(txtSiire.Text)
             .mudtKey.intDDATE = fncCheck_CInt(txtDDate.Text)
@@ -324,9 +324,7 @@ Partial Public Class frmMT0327
 
     Private Sub subCheckUpdateMeisaiErr()
 
-        Dim lngLoop As Integer
         Dim intCnt As Integer
-        Dim intCnt_Dsp As Integer
         Dim bln商品存在 As Boolean
         Dim intT As Integer
 
@@ -336,8 +334,7 @@ Partial Public Class frmMT0327
         ReDim gobjSYOHN.mudtSYOHN(0)
         ReDim gobjBumon.mudtBUMON(0)
 
-        For lngLoop = 1 To mrsMEISAI.MaxMRows
-            intCnt = lngLoop
+        For intCnt = 1 To mrsMEISAI.MaxMRows
 
             ' Only rows still carrying error 99999999 and not deleted are rechecked. A JAN of 0
             ' skips the item lookup, but the department must still exist.
@@ -375,8 +372,7 @@ Partial Public Class frmMT0327
                         ' one less than its detail index. Failed rows keep their error and color.
                         gudtMeisai(intCnt).intERR = 0
 
-                        intCnt_Dsp = intCnt - 1
-                        mrsMEISAI.MRows(intCnt_Dsp).BackColor = Color.GreenYellow
+                        mrsMEISAI.MRows(intCnt - 1).BackColor = Color.GreenYellow
 
                     End If
 

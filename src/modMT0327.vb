@@ -137,16 +137,16 @@ Module modMT0327
 
     '色の設定
     Public gcolFフリー As Color = Color.Black                               'Ｆｘ非選択時の色指定
-    Public gcolF新規 As Color = System.Drawing.Color.FromArgb(CType(40, Byte), CType(255, Byte), CType(40, Byte))
-    Public gcolF変更 As Color = System.Drawing.Color.FromArgb(CType(255, Byte), CType(130, Byte), CType(0, Byte))
-    Public gcolF削除 As Color = System.Drawing.Color.FromArgb(CType(255, Byte), CType(0, Byte), CType(130, Byte))
-    Public gcolF印字 As Color = System.Drawing.Color.FromArgb(CType(0, Byte), CType(130, Byte), CType(255, Byte))
+    Public gcolF新規 As Color = System.Drawing.Color.FromArgb(40, 255, 40)
+    Public gcolF変更 As Color = System.Drawing.Color.FromArgb(255, 130, 0)
+    Public gcolF削除 As Color = System.Drawing.Color.FromArgb(255, 0, 130)
+    Public gcolF印字 As Color = System.Drawing.Color.FromArgb(0, 130, 255)
 
-    Public gcolBフリー As Color = System.Drawing.Color.FromArgb(CType(235, Byte), CType(235, Byte), CType(235, Byte))
-    Public gcolB新規 As Color = System.Drawing.Color.FromArgb(CType(190, Byte), CType(255, Byte), CType(190, Byte))
-    Public gcolB変更 As Color = System.Drawing.Color.FromArgb(CType(255, Byte), CType(255, Byte), CType(190, Byte))
-    Public gcolB削除 As Color = System.Drawing.Color.FromArgb(CType(255, Byte), CType(190, Byte), CType(255, Byte))
-    Public gcolB印字 As Color = System.Drawing.Color.FromArgb(CType(190, Byte), CType(255, Byte), CType(255, Byte))
+    Public gcolBフリー As Color = System.Drawing.Color.FromArgb(235, 235, 235)
+    Public gcolB新規 As Color = System.Drawing.Color.FromArgb(190, 255, 190)
+    Public gcolB変更 As Color = System.Drawing.Color.FromArgb(255, 255, 190)
+    Public gcolB削除 As Color = System.Drawing.Color.FromArgb(255, 190, 255)
+    Public gcolB印字 As Color = System.Drawing.Color.FromArgb(190, 255, 255)
 
     '処理名称定義
     Public gstrフリー処理 As String = ""
