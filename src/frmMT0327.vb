@@ -1,13 +1,8 @@
 Imports GrapeCity.Win.ElTabelle
 Imports System.ComponentModel
-Imports GrapeCity.Win.MultiRow
 Imports System.Data.OracleClient
 Imports System.Xml
 Imports FrmPassWard
-Imports ActiveReports
-Imports common
-Imports common.frmMASTER_GET
-Imports NnsTextBox.textbox
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmMT0327
