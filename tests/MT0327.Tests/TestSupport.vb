@@ -162,7 +162,7 @@ Public Module TestSupport
         KeyUp(frm, Keys.ShiftKey)
     End Sub
 
-    ''' <summary>J3 の手順で赤伝 5001 から黒伝（伝票番号 1）を登録する。blnPrint = 伝票印刷 (DENPR 2)</summary>
+    ''' <summary>黒伝の新規登録の手順で赤伝 5001 から黒伝（伝票番号 1）を登録する。blnPrint = 伝票印刷 (DENPR 2)</summary>
     Public Sub MakeBlackSlip(ByVal frm As frmMT0327, Optional ByVal blnPrint As Boolean = False)
         Enter(frm.txtH_Denp, "5001")
         Enter(frm.txtDenp, "")

@@ -1,4 +1,4 @@
-''' <summary>J4〜J6 と伝票規則のテストが使う操作（伝票の選択・読出し）</summary>
+''' <summary>検索・変更・削除と伝票規則のテストが使う操作（伝票の選択・読出し）</summary>
 Public MustInherit Class SlipSteps
 
     ''' <summary>次の伝票選択画面で一覧の区分を lstKubn に取り、先頭の伝票を選ぶ</summary>
@@ -21,8 +21,8 @@ Public MustInherit Class SlipSteps
 
 End Class
 
-''' <summary>J4 検索 (F11)</summary>
-Public Class J04_SearchTests
+''' <summary>検索 (F11)</summary>
+Public Class SearchTests
     Inherits SlipSteps
 
     <Fact>
@@ -60,8 +60,8 @@ Public Class J04_SearchTests
 
 End Class
 
-''' <summary>J5 変更 (F7)</summary>
-Public Class J05_ChangeTests
+''' <summary>変更 (F7)</summary>
+Public Class ChangeTests
     Inherits SlipSteps
 
     <Fact>
@@ -97,8 +97,8 @@ Public Class J05_ChangeTests
 
 End Class
 
-''' <summary>J6 削除 (F8)</summary>
-Public Class J06_DeleteTests
+''' <summary>削除 (F8)</summary>
+Public Class DeleteTests
     Inherits SlipSteps
 
     <Fact>

@@ -1,7 +1,7 @@
 Imports System.Xml.Linq
 
-''' <summary>J9 設定（F17 = Shift+F5 → frmMT0327_設定、スーパーパスワード、編集、F12）</summary>
-Public Class J09_SettingsTests
+''' <summary>設定（F17 = Shift+F5 → frmMT0327_設定、スーパーパスワード、編集、F12）</summary>
+Public Class SettingsTests
 
     Private Shared ReadOnly mstrXml As String = IO.Path.Combine(Application.StartupPath, "INI", "MT0327_赤黒入力.xml")
     Private Shared mstrShown As String                          '設定画面の掛率の行に出ていた初期値

@@ -1,5 +1,5 @@
-''' <summary>J1 起動</summary>
-Public Class J01_StartTests
+''' <summary>起動</summary>
+Public Class StartTests
 
     <Fact>
     Public Sub StartShowsHeaderKeysCombosAndPrinterInNewMode()

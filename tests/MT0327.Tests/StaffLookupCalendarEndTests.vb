@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports System.Xml.Linq
 
-''' <summary>J2・J10・J11・J13 共通: 一覧・カレンダー画面への応答、初期設定ファイルの書き換え</summary>
-Public MustInherit Class J02_J13_Base
+''' <summary>担当者・マスター参照・カレンダー・取消終了のテスト共通: 一覧・カレンダー画面への応答、初期設定ファイルの書き換え</summary>
+Public MustInherit Class DialogSteps
 
     ''' <summary>マスター一覧（種類 intMaster）でコード lngCD の行を Enter で選ぶ。0 は取消</summary>
     Protected Shared Sub AnswerPick(ByVal intMaster As Integer, ByVal lngCD As Long)
@@ -40,9 +40,9 @@ Public MustInherit Class J02_J13_Base
 
 End Class
 
-''' <summary>J2 担当者（F13 = Shift+F1、起動時の未登録担当者）</summary>
-Public Class J02_StaffTests
-    Inherits J02_J13_Base
+''' <summary>担当者（F13 = Shift+F1、起動時の未登録担当者）</summary>
+Public Class StaffTests
+    Inherits DialogSteps
 
     <Fact>
     Public Sub ShiftF1PicksAStaffWithPasswordAndUpdatesTheHeader()
@@ -89,9 +89,9 @@ Public Class J02_StaffTests
 
 End Class
 
-''' <summary>J10 マスター参照（Home・ダブルクリック → frmMASTER_GET、コンボ選択）</summary>
-Public Class J10_LookupTests
-    Inherits J02_J13_Base
+''' <summary>マスター参照（Home・ダブルクリック → frmMASTER_GET、コンボ選択）</summary>
+Public Class LookupTests
+    Inherits DialogSteps
 
     <Fact>
     Public Sub HomeDoubleClickOrComboFillCodeAndName()
@@ -141,9 +141,9 @@ Public Class J10_LookupTests
 
 End Class
 
-''' <summary>J11 カレンダー（Home・ダブルクリック・項目名クリック）</summary>
-Public Class J11_CalendarTests
-    Inherits J02_J13_Base
+''' <summary>カレンダー（Home・ダブルクリック・項目名クリック）</summary>
+Public Class CalendarTests
+    Inherits DialogSteps
 
     <Fact>
     Public Sub HomeOrLabelClickWritesThePickedDate()
@@ -179,9 +179,9 @@ Public Class J11_CalendarTests
 
 End Class
 
-''' <summary>J13 取消・終了（F3 / F1）</summary>
-Public Class J13_CancelEndTests
-    Inherits J02_J13_Base
+''' <summary>取消・終了（F3 / F1）</summary>
+Public Class CancelEndTests
+    Inherits DialogSteps
 
     <Fact>
     Public Sub ProcessingStoreStaysInTheLockedStoreBoxAtStartAndAfterF3()

@@ -1,8 +1,8 @@
 Imports System.Data.OracleClient
 Imports DataDynamics.ActiveReports
 
-''' <summary>J7 印刷 (F9)</summary>
-Public Class J07_PrintTests
+''' <summary>印刷 (F9)</summary>
+Public Class PrintTests
     Inherits PrintSteps
 
     <Fact>
@@ -49,8 +49,8 @@ Public Class J07_PrintTests
 
 End Class
 
-''' <summary>J8 印刷済解除 (F15 = Shift+F3)</summary>
-Public Class J08_PrintFlagClearTests
+''' <summary>印刷済解除 (F15 = Shift+F3)</summary>
+Public Class PrintFlagClearTests
     Inherits PrintSteps
 
     <Fact>
@@ -75,10 +75,10 @@ Public Class J08_PrintFlagClearTests
 
 End Class
 
-''' <summary>J7・J8・帳票の規則のテストが使う操作と読み出し</summary>
+''' <summary>印刷・印刷済解除・帳票の規則のテストが使う操作と読み出し</summary>
 Public MustInherit Class PrintSteps
 
-    ''' <summary>J3 の手順で赤伝 5001 から黒伝 (伝票番号 1、端末 1) を登録する。blnPrint = 伝票印刷 (DENPR 2)</summary>
+    ''' <summary>黒伝の新規登録の手順で赤伝 5001 から黒伝 (伝票番号 1、端末 1) を登録する。blnPrint = 伝票印刷 (DENPR 2)</summary>
     Protected Shared Sub QueueBlackSlip(ByVal frm As frmMT0327, Optional ByVal blnPrint As Boolean = True)
         MakeBlackSlip(frm, blnPrint)
         glstMessages.Clear()

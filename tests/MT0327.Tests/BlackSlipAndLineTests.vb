@@ -1,7 +1,7 @@
 Imports System.Data.OracleClient
 
-''' <summary>J3・J12 共通: 明細セルへの入力、ＤＢの準備と読み出し</summary>
-Public MustInherit Class J03_J12_Base
+''' <summary>黒伝登録・明細編集のテスト共通: 明細セルへの入力、ＤＢの準備と読み出し</summary>
+Public MustInherit Class LineSteps
 
     ''' <summary>明細 intRow 行の strKey セルへ移り、打ち込んで Enter</summary>
     Protected Shared Sub Cell(ByVal frm As frmMT0327, ByVal intRow As Integer, ByVal strKey As String, ByVal strText As String)
@@ -31,9 +31,9 @@ Public MustInherit Class J03_J12_Base
 
 End Class
 
-''' <summary>J3 黒伝の新規登録</summary>
-Public Class J03_NewBlackSlipTests
-    Inherits J03_J12_Base
+''' <summary>黒伝の新規登録</summary>
+Public Class NewBlackSlipTests
+    Inherits LineSteps
 
     <Fact>
     Public Sub ReturnSlipBecomesBlackSlipWithSetExpandedTagsWrittenAndReturnSlipLinked()
@@ -90,9 +90,9 @@ Public Class J03_NewBlackSlipTests
 
 End Class
 
-''' <summary>J12 明細の編集</summary>
-Public Class J12_LineEditTests
-    Inherits J03_J12_Base
+''' <summary>明細の編集</summary>
+Public Class LineEditTests
+    Inherits LineSteps
 
     <Fact>
     Public Sub QuantityAndCostTypedIntoRow0GiveTheLineAndSlipTotals()
