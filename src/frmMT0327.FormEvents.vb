@@ -588,7 +588,6 @@ Partial Public Class frmMT0327
 
             Case F9_印刷
                 Dim sqlAns As String = Nothing
-                Dim intPrinMode As Integer = 1  '0=プレビュー、1=印刷
                 ' In new mode the print SQL is built for the store in txtTenpo. Otherwise a slip
                 ' must already be shown in the grid.
                 If genmMode = 処理Mode.新規 Then

@@ -106,8 +106,6 @@ Partial Public Class frmMT0327
     ''' </summary>
     Private Function fncGetSiireInfo(ByVal intSiire As Integer) As Boolean
         Dim blnRet As Boolean = False
-        Dim strMaxNinusi As String = ""
-        Dim strMaxTesuuryou As String = ""
 
         ' Recreated as a single-element array so only this company and code are looked up.
         gobjSiire.mudtSIIRE = New clsSIIRE.mclsSIIRE.Data(0) {}     '1.0.2.4

@@ -201,7 +201,6 @@ Public Class frmMT0327_設定
             subSetComboBox(mcboUse(I), gudt項目(I).intLevel)
             subSetComboBox(mcboInit(I), gudt項目(I).intInit)
 
-            Dim intNewSet As Integer = modMyTool.fncCheck_CInt(gudt項目(I).strNewSet.Trim)
             ' Slots 4 and 7 show the ini store and staff values instead of strNewSet. Saving then
             ' writes that text back into strNewSet.
             Select Case I
